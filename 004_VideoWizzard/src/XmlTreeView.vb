@@ -1,0 +1,72 @@
+Imports System.Xml
+''' <summary>
+''' Each XML element becomes one tree node keyed by its element name. The root element itself gets
+''' no node, only its descendants.
+''' </summary>
+Public Class XmlTreeView
+
+    'to load the nodes
+    Public Shared Sub LoadFromXml(ByVal FileName As String, ByVal TheTreeView As TreeView)
+        'create a new xmldocument
+        Dim xDoc As New XmlDocument()
+        'load the xml from filename
+        xDoc.Load(FileName)
+        'now we populate the treeview
+        FillTreeView(TheTreeView.Nodes, xDoc.DocumentElement)
+    End Sub
+
+    'fill the treeview
+    Private Shared Sub FillTreeView(ByVal CurrentNodes As TreeNodeCollection, ByVal xNode As XmlNode)
+        Dim i As Integer = 0
+        Dim S As String = ""
+        Try
+            S = xNode.Attributes("ICN").InnerText
+        Catch ex As Exception
+        End Try
+        Try
+            S = xNode.Attributes("Name").InnerText
+        Catch ex As Exception
+        End Try
+        'create treeNode from current xmlnode
+        For Each xN As XmlNode In xNode.ChildNodes
+            ' A missing attribute makes the indexer return Nothing, so InnerText throws. The empty
+            ' Catch lets the node still be added.
+            Try
+                S = xN.Attributes("Name").InnerText
+            Catch
+            End Try
+            Try
+                ' ICN becomes the node's image index. Non-numeric text makes CInt throw, and that
+                ' is ignored.
+                i = CInt(xN.Attributes("ICN").InnerText)
+            Catch
+            End Try
+            'now add the node
+            FillTreeView(CurrentNodes.Add(xN.Name, S, i).Nodes, xN)
+        Next
+
+    End Sub
+
+    ' to save the nodes
+    Public Shared Sub SaveToXml(ByVal FileName As String, ByVal TheTreeView As TreeView)
+        'create a new xmldocument
+        Dim xDoc As New XmlDocument()
+        'write the starting element <Nodes></Nodes>
+        xDoc.LoadXml("<Nodes></Nodes>")
+        'save the nodes
+        SaveNodes(xDoc.DocumentElement, TheTreeView.Nodes)
+        'now save the xmlfile
+        xDoc.Save(FileName)
+    End Sub
+
+    'we save the nodes
+    Private Shared Sub SaveNodes(ByVal xNode As XmlNode, ByVal CurrentNodes As TreeNodeCollection)
+        For Each tn As TreeNode In CurrentNodes
+            Debug.WriteLine(tn.Text)
+            ' Element names come from node text, so text must be a valid XML name or CreateElement
+            ' throws.
+            SaveNodes(xNode.AppendChild(xNode.OwnerDocument.CreateElement(tn.Text)), tn.Nodes)
+        Next
+    End Sub
+
+End Class
