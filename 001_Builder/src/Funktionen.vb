@@ -13,7 +13,7 @@ Public Class Funktionen
     Public Declare Function GetPrivateProfileString Lib "kernel32" Alias "GetPrivateProfileStringA" ( _
         ByVal lpApplicationName As String, _
         ByVal lpSchlüsselName As String, _
-        ByVal lpDefault As String, _
+        <MarshalAs(UnmanagedType.LPStr)> ByVal lpDefault As String, _
         ByVal lpReturnedString As String, _
         ByVal nSize As Integer, _
         ByVal lpFileName As String) As Integer
@@ -173,6 +173,9 @@ Public Class Funktionen
             Else
                 ' Only the first line is read, to get the section name. A listed file that is
                 ' absent makes the constructor throw.
+                TreeData = New Daten_Tree
+                TreeData.Datei = Datei
+                List.Add(TreeData)
                 Dim _STR As System.IO.StreamReader = New System.IO.StreamReader(TreePath & "\" & Datei)
                 AktuelleRubrikStr = Replace(_STR.ReadLine, "[", "")
                 AktuelleRubrikStr = Replace(AktuelleRubrikStr, "]", "")
@@ -197,7 +200,17 @@ Public Class Funktionen
                     If _eintragstr = "" Then
                         Exit For
                     End If
-
+                    Dim Details As New Daten_Tree_Details
+                    Details.Name = _eintragstr
+                    Details.FilterSection = Lesen(_eintrag1, "FilterSection", TreePath & "\" & Datei)
+                    Details.Icons = Lesen(_eintrag1, "Icon", TreePath & "\" & Datei)
+                    Details.Types = Lesen(_eintrag1, "Types", TreePath & "\" & Datei)
+                    For sp As Integer = 1 To 300
+                        Dim _ScanPath As String = Lesen(_eintrag1, "ScanPath" & sp, TreePath & "\" & Datei)
+                        If _ScanPath = "" Then Exit For
+                        Details.ScanPath.Add(_ScanPath)
+                    Next sp
+                    TreeData.Inhalt.Add(Details)
 
                 Next ii
             End If
@@ -228,6 +241,16 @@ Public Class Funktionen
         Next bi
 
         If _Bit2 < 0 Then _Bit2 = _Bit2 * -1 'Wert muss positiv sein
+
+        'Checkstate als Zahl in die Stellen _Bit1 bis _Bit2 schreiben, die übrigen Bits bleiben
+        For bi = _Bit1 To _Bit2
+            BitList(bi) = (_checkstate >> (bi - _Bit1)) And 1
+        Next bi
+        Dim _Ergebnis As Integer = 0
+        For bi = 0 To 31
+            If BitList(bi) = 1 Then _Ergebnis = _Ergebnis Or (1 << bi)
+        Next bi
+        Return _Ergebnis
 
     End Function
     ''' <summary>

@@ -403,7 +403,7 @@ Partial Public Class BrinoliaIniHelper
                 End If
             End If
         End If
-
+        Return Rueckgabe
     End Function
     ''' <summary>
     ''' Returns, in order: an optional CDIn or CDOut marker, the header section's name, the names of
