@@ -51,3 +51,28 @@ Public Class BuilderBitTests
         Assert.Equal(New String() {"0", "0", "0"}, F.IconIDfestlegen("_50_0", Texte).ToArray())
     End Sub
 End Class
+
+Public Class BuilderWindowTests
+    <Fact>
+    Public Sub HWND_FindsAWindowByItsPosition()
+        Dim F As New Builder.Funktionen
+        Dim Form As New Form
+        Dim Panel As New Panel With {.Dock = DockStyle.Fill}
+        Dim Erster As New Button, Zweiter As New Button With {.Left = 100}, Dritter As New Button With {.Left = 200}
+        Panel.Controls.AddRange({Erster, Zweiter, Dritter})
+        Form.Controls.Add(Panel)
+        Form.Show()
+        Application.DoEvents()
+        Try
+            ' Under X11 each control is a frame window holding its client window (the control's
+            ' Handle); the panel's children are stacked bottom to top. Level 2 steps past its only
+            ' child and, at the missing sibling, starts again at that child.
+            Assert.Equal(Zweiter.Handle, F.HWND(2, 3, 0, 0, Panel.Handle, False))
+            Assert.Equal(Erster.Handle, F.HWND(3, 3, 0, 0, Panel.Handle, False))
+            Assert.Equal(Zweiter.Handle, F.HWND(9, 2, 3, 0, Panel.Handle, True))
+            Assert.Equal(IntPtr.Zero, F.HWND(1, 0, 0, 0, Panel.Handle, False))
+        Finally
+            Form.Close()
+        End Try
+    End Sub
+End Class

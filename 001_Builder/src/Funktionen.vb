@@ -5,7 +5,7 @@ Public Class Funktionen
     ''' Passing Nothing for class and title makes FindWindowEx match any child, so HWND picks
     ''' windows by position only.
     ''' </summary>
-    Private Declare Auto Function FindWindowEx Lib "user32.dll" (ByVal parentHandle As IntPtr, ByVal childAfter As IntPtr, ByVal lpClassName As String, ByVal lpWindowTitle As String) As IntPtr
+    Private Declare Auto Function FindWindowEx Lib "user32.dll" (ByVal parentHandle As IntPtr, ByVal childAfter As IntPtr, <MarshalAs(UnmanagedType.LPStr)> ByVal lpClassName As String, <MarshalAs(UnmanagedType.LPStr)> ByVal lpWindowTitle As String) As IntPtr
     ''' <summary>
     ''' This is the ANSI entry point. The return value is the number of characters copied, without
     ''' the terminating null, so callers cut the buffer to that length.
