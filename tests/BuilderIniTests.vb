@@ -1,24 +1,6 @@
-Imports System.Windows.Forms
-
 Public Class BuilderIniTests
-    Implements IDisposable
+    Inherits MitOrdner
     Private ReadOnly F As New Builder.Funktionen
-    Private ReadOnly Ordner As String = Path.Combine(Path.GetTempPath(), "builder_" & Guid.NewGuid().ToString("N"))
-
-    Public Sub New()
-        Directory.CreateDirectory(Ordner)
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Directory.Delete(Ordner, True)
-    End Sub
-
-    Private Function Datei(Name As String, ParamArray Zeilen() As String) As String
-        Dim Pfad As String = Path.Combine(Ordner, Name)
-        Directory.CreateDirectory(Path.GetDirectoryName(Pfad))
-        File.WriteAllLines(Pfad, Zeilen)
-        Return Pfad
-    End Function
 
     <Fact>
     Public Sub Lesen_ValueOrEmpty()
@@ -69,6 +51,6 @@ Public Class BuilderIniTests
         Assert.Equal("Baenke", Liste(0).Inhalt(0).Name)
         Assert.Empty(Liste(0).Inhalt(0).ScanPath)
         Assert.Single(Liste(1).Inhalt)
-        Assert.Empty(F.TreeLesen(Path.Combine(Ordner, "nothing")))
+        Assert.Empty(F.TreeLesen(Ordner & "\nothing"))
     End Sub
 End Class

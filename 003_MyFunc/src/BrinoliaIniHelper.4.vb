@@ -273,6 +273,7 @@ Partial Public Class BrinoliaIniHelper
     Public Function GetAsci(ByVal Test As String) As String
         Dim INT2 As Integer = 0
         For i As Integer = 1 To Len(Test)
+            INT2 += Asc(Mid(Test, i, 1))
         Next
         Return INT2
     End Function
