@@ -98,6 +98,9 @@ Public Class frm_Auswahl
 
         ' währen eines Resize wird die SplitterDistance auf das Maximum gesetzt
         ' dadurch gibt es eine Fehlermeldung!
+        ' Mono scales the form to its font inside InitializeComponent, before the docked split
+        ' containers follow; the distances are set once the window exists.
+        If Not IsHandleCreated Then Exit Sub
 
         SplitContainer1.SplitterDistance = 300
 
