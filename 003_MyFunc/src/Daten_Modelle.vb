@@ -191,7 +191,7 @@ Partial Public Class BrinoliaIniHelper
                 PreSignDaten = .GetBRINOLIAAxisInfo(T, AX_Name, A_NR)
                 PreSignDaten = .GetAxisInfo(A_NR, AX_Name_B, Min, Max)
 
-                If Not AX_Name.StartsWith(Chr(0)) Then
+                If Not AX_Name.StartsWith(Chr(0), StringComparison.Ordinal) Then
                     AX_Name = AX_Name.Replace(Chr(0) & "#", "")
                     AX_Name = AX_Name.Replace("#", "")
 
