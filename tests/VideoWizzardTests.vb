@@ -2,14 +2,16 @@ Imports System.Windows.Forms
 Imports DirectShow
 
 Public Module Fenster
-    ''' <summary>Lets the forms of this thread handle their messages for the given time.</summary>
-    Public Sub Warten(Millisekunden As Integer)
-        Dim Uhr As Diagnostics.Stopwatch = Diagnostics.Stopwatch.StartNew()
-        While Uhr.ElapsedMilliseconds < Millisekunden
+    ''' <summary>Lets the forms of this thread handle their messages until the condition holds, for 5 s at most.</summary>
+    Public Function WartenBis(Bedingung As Func(Of Boolean)) As Boolean
+        Dim Uhr As Stopwatch = Stopwatch.StartNew()
+        Do
             Application.DoEvents()
+            If Bedingung() Then Return True
             Threading.Thread.Sleep(10)
-        End While
-    End Sub
+        Loop While Uhr.ElapsedMilliseconds < 5000
+        Return False
+    End Function
 
     Public Sub Ziehen(Regler As TrackBar, Wert As Integer)
         Regler.Value = Wert
@@ -44,7 +46,7 @@ Public Class AuswahlTests
     Public Sub SelectingATopic_PlaysIt_AndTheControlsActOnThePlayer()
         Dim Auswahl As VideoWizzard.frm_Auswahl = VideoWizzard.Programm.AuswahlLaden()
         Auswahl.Show()
-        Warten(200)
+        Assert.True(WartenBis(Function() Auswahl.lbl_Thema.Text = "Erste Schritte mit der Anlage"))
         Dim Player As MediaPlayer = CType(GetType(VideoWizzard.frm_Auswahl).GetProperty("player", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Auswahl), MediaPlayer)
         Assert.Equal(New String() {"Erste Schritte", "Rollmaterial"}, Auswahl.TreeView1.Nodes.Cast(Of TreeNode).Select(Function(N) N.Text).ToArray())
         Assert.Equal(MediaPlayerState.Stopped, Player.State)
@@ -54,9 +56,7 @@ Public Class AuswahlTests
         Assert.Equal(UCase(Application.StartupPath & "\Video\") & "EINFUEHRUNG.AVI", Player.MediaFile)
         Assert.Equal(MediaPlayerState.Playing, Player.State)
         Assert.Equal(3000, Auswahl.TrackBar1.Maximum)
-        Warten(300)
-        Assert.True(Auswahl.TrackBar1.Value > 0)
-        Assert.EndsWith(" / 00:00:03", Auswahl.Label1.Text)
+        Assert.True(WartenBis(Function() Auswahl.TrackBar1.Value > 0 And Auswahl.Label1.Text.EndsWith(" / 00:00:03")))
 
         Auswahl.btn_Pause.PerformClick()
         Assert.Equal(MediaPlayerState.Paused, Player.State)
@@ -68,8 +68,7 @@ Public Class AuswahlTests
         Assert.Equal(10, Player.Volume)
         Auswahl.btn_Stop.PerformClick()
         Assert.Equal(MediaPlayerState.Stopped, Player.State)
-        Warten(100)
-        Assert.Equal("00:00:00 / 00:00:00", Auswahl.Label1.Text)
+        Assert.True(WartenBis(Function() Auswahl.Label1.Text = "00:00:00 / 00:00:00"))
 
         Auswahl.btn_ende.PerformClick()
         Assert.True(Auswahl.IsDisposed)
@@ -104,7 +103,7 @@ Public Class VideoTests
         MediaPlayerTests.AviSchreiben(Video, 250, 64, 48)
         Dim Bildschirm As VideoWizzard.frm_Video = VideoWizzard.Programm.VideoStarten(Video)
         Try
-            Warten(300)
+            Assert.True(WartenBis(Function() Bildschirm.player.Position > TimeSpan.Zero))
             Assert.Equal(MediaPlayerState.Playing, Bildschirm.player.State)
             Bildschirm.btn_Pause.PerformClick()
             Assert.Equal(MediaPlayerState.Paused, Bildschirm.player.State)
@@ -122,18 +121,33 @@ Public Class VideoTests
     End Sub
 
     <Fact>
-    Public Sub AtTheEnd_TheMessageShows_AndGoesAfterTheWait()
+    Public Sub AtTheEnd_TheMessageShows_AndTheTimerWaits()
         MediaPlayerTests.AviSchreiben(Video, 5, 64, 48)
         VideoWizzard.Programm.TextMeldung = "Das Video ist zu Ende."
-        VideoWizzard.Programm.WarteZeit = 500
+        VideoWizzard.Programm.WarteZeit = 700
         Dim Bildschirm As VideoWizzard.frm_Video = VideoWizzard.Programm.VideoStarten(Video)
-        Dim Meldung As Func(Of Boolean) = Function() Application.OpenForms.Cast(Of Form).Any(Function(F) F.Controls.Cast(Of Control).Any(Function(C) C.Text = "Das Video ist zu Ende."))
-        Warten(400)
+        Dim Meldung As Form = Nothing
+        Assert.True(WartenBis(Function()
+                                  Meldung = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(F) F.Controls.Cast(Of Control).Any(Function(C) C.Text = "Das Video ist zu Ende."))
+                                  Return Meldung IsNot Nothing
+                              End Function))
         Assert.True(Bildschirm.IsDisposed)
-        Assert.True(Meldung())
         Assert.True(VideoWizzard.Programm.EigenerTimer.Enabled)
-        Warten(600)
-        Assert.False(Meldung())
-        Assert.False(VideoWizzard.Programm.EigenerTimer.Enabled)
+        Assert.Equal(700, VideoWizzard.Programm.EigenerTimer.Interval)
+        ' What the timer does when it fires (the program ends) is the next test's, in a process of its own.
+        VideoWizzard.Programm.EigenerTimer.Stop()
+        Meldung.Close()
+    End Sub
+
+    <Fact>
+    Public Sub WithThreeArguments_TheProgramEndsByItselfAfterTheWait()
+        MediaPlayerTests.AviSchreiben(Video, 5, 64, 48)
+        Dim Programm As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "VideoWizzard.exe")
+        Dim Uhr As Stopwatch = Stopwatch.StartNew()
+        Using Prozess As Process = Process.Start(New ProcessStartInfo("mono", $"""{Programm}"" ""{Video}"" Ende 1000") With {.UseShellExecute = False})
+            Assert.True(Prozess.WaitForExit(20000))
+            Assert.Equal(0, Prozess.ExitCode)
+        End Using
+        Assert.True(Uhr.ElapsedMilliseconds >= 1200)
     End Sub
 End Class
