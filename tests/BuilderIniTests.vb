@@ -4,8 +4,9 @@ Public Class BuilderIniTests
 
     <Fact>
     Public Sub Lesen_ValueOrEmpty()
-        Dim Ini As String = Datei("a.ini", "[Sec]", "Key = ""quoted value"" ", "[Other]", "Key=2")
+        Dim Ini As String = Datei("a.ini", "[Sec]", "Key = ""quoted value"" ", "[Other]", "Key=2", "Name_GER=Bänke und Straße")
         Assert.Equal("quoted value", F.Lesen("sec", "KEY", Ini))
+        Assert.Equal("Bänke und Straße", F.Lesen("Other", "Name_GER", Ini))
         Assert.Equal("2", F.Lesen("Other", "Key", Ini))
         Assert.Equal("", F.Lesen("Sec", "Missing", Ini))
         Assert.Equal("", F.Lesen("Sec", "Key", Ini & ".missing"))

@@ -54,23 +54,24 @@ End Class
 
 Public Class BuilderWindowTests
     <Fact>
-    Public Sub HWND_FindsAWindowByItsPosition()
+    Public Sub HWND_FindsAWindowByItsPosition_InWindowsOrder()
         Dim F As New Builder.Funktionen
         Dim Form As New Form
-        Dim Panel As New Panel With {.Dock = DockStyle.Fill}
-        Dim Erster As New Button, Zweiter As New Button With {.Left = 100}, Dritter As New Button With {.Left = 200}
-        Panel.Controls.AddRange({Erster, Zweiter, Dritter})
-        Form.Controls.Add(Panel)
+        Dim A As New Button, B As New Panel With {.Left = 100}, C As New Button With {.Left = 300}
+        Dim B1 As New Button, B2 As New Button With {.Top = 30}, B3 As New Button With {.Top = 60}
+        B.Controls.AddRange({B1, B2, B3})
+        Form.Controls.AddRange({A, B, C})
         Form.Show()
         Application.DoEvents()
         Try
-            ' Under X11 each control is a frame window holding its client window (the control's
-            ' Handle); the panel's children are stacked bottom to top. Level 2 steps past its only
-            ' child and, at the missing sibling, starts again at that child.
-            Assert.Equal(Zweiter.Handle, F.HWND(2, 3, 0, 0, Panel.Handle, False))
-            Assert.Equal(Erster.Handle, F.HWND(3, 3, 0, 0, Panel.Handle, False))
-            Assert.Equal(Zweiter.Handle, F.HWND(9, 2, 3, 0, Panel.Handle, True))
-            Assert.Equal(IntPtr.Zero, F.HWND(1, 0, 0, 0, Panel.Handle, False))
+            ' As Windows' FindWindowEx gives them: Controls(0) first, each as the control's own Handle.
+            Assert.Equal(B.Handle, F.HWND(2, 0, 0, 0, Form.Handle, False))
+            Assert.Equal(C.Handle, F.HWND(3, 0, 0, 0, Form.Handle, False))
+            Assert.Equal(B2.Handle, F.HWND(2, 2, 0, 0, Form.Handle, False))
+            Assert.Equal(B3.Handle, F.HWND(9, 2, 3, 0, Form.Handle, True))
+            ' Past the last child FindWindowEx gives 0, and the next step starts again at the first.
+            Assert.Equal(A.Handle, F.HWND(5, 0, 0, 0, Form.Handle, False))
+            Assert.Equal(IntPtr.Zero, F.HWND(1, 0, 0, 0, Form.Handle, False))
         Finally
             Form.Close()
         End Try

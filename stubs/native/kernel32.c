@@ -102,7 +102,7 @@ int GetPrivateProfileStringA(const char *section, const char *key, const char *d
     Lines l;
     const char *result = def ? def : "";
     char *value = NULL;
-    int first, line, end, n;
+    int first, line, end, n, i, chars = 0;
     if (section && key && read_lines(file, &l)) {
         first = find_section(&l, section);
         line = first < 0 ? -1 : find_key(&l, first, key, &end);
@@ -123,7 +123,10 @@ int GetPrivateProfileStringA(const char *section, const char *key, const char *d
     memcpy(buffer, result, n);
     buffer[n] = 0;
     free(value);
-    return n;
+    /* Mono marshals the callers' strings as UTF-8 and they cut by characters: count those, not bytes. */
+    for (i = 0; i < n; i++)
+        if (((unsigned char)buffer[i] & 0xC0) != 0x80) chars++;
+    return chars;
 }
 
 int WritePrivateProfileStringA(const char *section, const char *key, const char *value,
