@@ -55,13 +55,16 @@ Public Class MyFuncFileTests
         Datei("RESOURCEN\LOK\LOK1.INI", "[FileInfo]", "Name_GER=""Lok 1 gruen""")
         Datei("RESOURCEN\LOK\LOK2.3DM", "modell")
         Datei("RESOURCEN\LOK\LOK2.INI", "[FileInfo]", "Name_GER=""Lok 2""")
+        Datei("RESOURCEN\BAU\BRüCKE.3DM", "modell")
+        Datei("RESOURCEN\BAU\BRÜCKE.INI", "[FileInfo]", "Name_GER=""Brücke_HD(GK3)""")
         Directory.CreateDirectory(Ordner & "/CATEGORIES")
         Using Db As New System.Data.SQLite.SQLiteConnection("Data Source=" & Ordner & "/CATEGORIES/Models.db")
             Db.Open()
             Dim Befehl As System.Data.SQLite.SQLiteCommand = Db.CreateCommand()
             Befehl.CommandText = "CREATE TABLE DB_KAT (sName TEXT, sPath TEXT, sbPfad TEXT);" &
                 "INSERT INTO DB_KAT VALUES ('Lok 1 gr" & ChrW(&HFFFD) & "n', '\LOK\LOK1.3DM', '');" &
-                "INSERT INTO DB_KAT VALUES ('Lok zwei', '\LOK\LOK2.3DM', '')"
+                "INSERT INTO DB_KAT VALUES ('Lok zwei', '\LOK\LOK2.3DM', '');" &
+                "INSERT INTO DB_KAT VALUES ('Br" & ChrW(&HFFFD) & "cke_HD(GK3)', '\BAU\BR" & ChrW(&HFFFD) & "CKE.3DM', '')"
             Befehl.ExecuteNonQuery()
         End Using
 
@@ -70,14 +73,16 @@ Public Class MyFuncFileTests
         Using Db As New System.Data.SQLite.SQLiteConnection("Data Source=" & Ordner & "/CATEGORIES/Models.db")
             Db.Open()
             Dim Befehl As System.Data.SQLite.SQLiteCommand = Db.CreateCommand()
-            Befehl.CommandText = "SELECT sName FROM DB_KAT ORDER BY sPath"
-            Dim Namen As New List(Of String)
+            Befehl.CommandText = "SELECT sName || '|' || sPath || '|' || sbPfad FROM DB_KAT ORDER BY sPath"
+            Dim Zeilen As New List(Of String)
             Using Leser = Befehl.ExecuteReader()
                 While Leser.Read()
-                    Namen.Add(Leser.GetString(0))
+                    Zeilen.Add(Leser.GetString(0))
                 End While
             End Using
-            Assert.Equal(New String() {"Lok 1 gruen", "Lok zwei"}, Namen.ToArray())
+            ' A _HD(GK3) row also gets its path repaired and the upper-case .INI path in sbPfad.
+            Assert.Equal(New String() {"Brücke_HD(GK3)|\BAU\BRüCKE.3DM|\BAU\BR" & ChrW(&HFFFD) & "CKE.INI",
+                                       "Lok 1 gruen|\LOK\LOK1.3DM|", "Lok zwei|\LOK\LOK2.3DM|"}, Zeilen.ToArray())
         End Using
     End Sub
 End Class

@@ -1,4 +1,4 @@
-''' <summary>The two checks for a running simulator, against a short-lived process under a matching name.</summary>
+''' <summary>The two checks for a running simulator, against a short-lived process under a matching name, and beside processes that end.</summary>
 Public Class MyFuncProcessTests
     <Fact>
     Public Sub RunningSimulator_FoundByVersion()
@@ -21,5 +21,26 @@ Public Class MyFuncProcessTests
         End Try
         Assert.False(H.IstEEPgestartet(16))
         Assert.False(H.BRINOLIA_Check(16))
+    End Sub
+
+    <Fact>
+    Public Sub RunningChecks_PassOverProcessesThatEndMeanwhile()
+        Dim H As New MyFunc.BrinoliaIniHelper
+        Dim Fertig As Boolean = False
+        Dim Starter As New Threading.Thread(Sub()
+                                                While Not Threading.Volatile.Read(Fertig)
+                                                    Process.Start(New ProcessStartInfo("/bin/true") With {.UseShellExecute = False}).WaitForExit()
+                                                End While
+                                            End Sub)
+        Starter.Start()
+        Try
+            For i As Integer = 1 To 60
+                Assert.False(H.BRINOLIA_Check(16))
+                Assert.False(H.IstEEPgestartet(16))
+            Next
+        Finally
+            Threading.Volatile.Write(Fertig, True)
+            Starter.Join()
+        End Try
     End Sub
 End Class

@@ -65,9 +65,7 @@ Public Class MyFuncRegistryTests
     <Fact>
     Public Sub FromVersion11_UserProfile_AndTheProgramFile()
         Schreiben(Registry.LocalMachine, "SOFTWARE\Trend\BRINOLIA 13.00\EEXP", "Directory", Programm, "Language", "ENG", "Steam", "False", "LastAnl", "Maschine.anl")
-        ' Windows ignores the case of value names, Mono's registry does not: StartNeu reads LastANL
-        ' and Starten LastAnl, so both spellings are written.
-        Schreiben(Registry.Users, Profil & "\Software\Trend\BRINOLIA 13.00\EEXP", "LastAnl", "Benutzer.anl", "LastANL", "Benutzer.anl", "CtrlWindow", "1", "Scan", "3",
+        Schreiben(Registry.Users, Profil & "\Software\Trend\BRINOLIA 13.00\EEXP", "LastAnl", "Benutzer.anl", "CtrlWindow", "1", "Scan", "3",
                   "Version", 851970, "MaxRasterpunkte", 800)
         Dim Daten As MyFunc.Daten_Start = H.StartNeu(13)
         Assert.False(Daten.VersionVorhanden)
@@ -80,6 +78,10 @@ Public Class MyFuncRegistryTests
         File.WriteAllText(Path.Combine(Programm, "BRINOLIA13.exe"), "")
         Assert.True(H.StartNeu(13).VersionVorhanden)
         Assert.Equal(Programm & "--##--" & Programm & "\Resourcen--##--2--##--1--##--3--##--Benutzer.anl", H.Starten(13))
+        ' Each version subtracts its own offset: 917506 is 14 x 65536 + 2.
+        Schreiben(Registry.LocalMachine, "SOFTWARE\Trend\BRINOLIA 14.00\EEXP", "Directory", Programm)
+        Schreiben(Registry.Users, Profil & "\Software\Trend\BRINOLIA 14.00\EEXP", "LastAnl", "Vierzehn.anl", "CtrlWindow", "0", "Scan", "1", "Version", 917506)
+        Assert.Equal(Programm & "--##--" & Programm & "\Resourcen--##--2--##--0--##--1--##--Vierzehn.anl", H.Starten(14))
     End Sub
 
     <Fact>

@@ -636,7 +636,7 @@ Partial Public Class BrinoliaIniHelper
                 Rec = Dir + "\Resourcen"
 
                 If VersionOld > 0 Then
-                    Vers2 = VersionOld - 786432
+                    Vers2 = VersionOld - 917504
                 Else
                     Vers2 = 0
                 End If
@@ -714,7 +714,7 @@ Partial Public Class BrinoliaIniHelper
                 Rec = Dir + "\Resourcen"
 
                 If VersionOld > 0 Then
-                    Vers2 = VersionOld - 786432
+                    Vers2 = VersionOld - 983040
                 Else
                     Vers2 = 0
                 End If

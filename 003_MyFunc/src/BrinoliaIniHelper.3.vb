@@ -241,20 +241,24 @@ Partial Public Class BrinoliaIniHelper
         Prozesse = System.Diagnostics.Process.GetProcesses
         Dim Rueckgabe As Boolean = False
         For Each Proz As System.Diagnostics.Process In Prozesse
-            If Not Environment.Is64BitOperatingSystem Then
-                If Proz.ProcessName.StartsWith("BRINOLIA") Then
-                    If Proz.ProcessName.StartsWith("BRINOLIA" & Version) Then
-                        Rueckgabe = True
+            Try
+                If Not Environment.Is64BitOperatingSystem Then
+                    If Proz.ProcessName.StartsWith("BRINOLIA") Then
+                        If Proz.ProcessName.StartsWith("BRINOLIA" & Version) Then
+                            Rueckgabe = True
+                        End If
                     End If
                 End If
-            End If
-            If Environment.Is64BitOperatingSystem Then
-                If Proz.ProcessName.StartsWith("BRINOLIA") And Proz.ProcessName.Contains("x64") Then
-                    If Proz.ProcessName.StartsWith("BRINOLIA" & Version) Then
-                        Rueckgabe = True
+                If Environment.Is64BitOperatingSystem Then
+                    If Proz.ProcessName.StartsWith("BRINOLIA") And Proz.ProcessName.Contains("x64") Then
+                        If Proz.ProcessName.StartsWith("BRINOLIA" & Version) Then
+                            Rueckgabe = True
+                        End If
                     End If
                 End If
-            End If
+            Catch ex As InvalidOperationException
+                ' The process ended after the list was taken (Mono reads its name only now): pass it over.
+            End Try
         Next
         Return Rueckgabe
     End Function
@@ -694,9 +698,8 @@ Partial Public Class BrinoliaIniHelper
                     db_command.CommandText = "UPDATE DB_KAT SET sbPfad = @Wert WHERE sPath LIKE @Pfad"
                     db_command.Parameters.Clear()
                     db_command.Parameters.AddWithValue("@Wert", DateinamenNeuIni)
-                    db_command.Parameters.AddWithValue("@Pfad", Original_Dateiname)
+                    db_command.Parameters.AddWithValue("@Pfad", Vergleich(1))
                     db_command.ExecuteNonQuery()
-                    Vergleich(1) = Original_Dateiname
                 End If
                 If System.IO.File.Exists(ResourcenPfad & Vergleich(1)) Then
                     Abfrage_1 = IniModellLesen(ResourcenPfad & Vergleich(1))

@@ -525,9 +525,7 @@ Partial Public Class BrinoliaIniHelper
 				' Set again before the per-user reads, so a failure below cannot leave it unset
 				' once BRINOLIAPath is known.
 				daten.BRINOLIA_ResPath = daten.BRINOLIAPath & "\Resourcen"
-				' Registry value names are case-insensitive, so LastANL reads the same value as
-				' LastAnl.
-				daten.LetzteAnlage = regkey2.GetValue("LastANL").ToString()
+				daten.LetzteAnlage = regkey2.GetValue("LastAnl").ToString()
 				daten.FensterFrei = regkey2.GetValue("CtrlWindow").ToString()
 				daten.ExTraWert = regkey2.GetValue("Scan").ToString()
 				daten.BRINOLIASubVersion = regkey2.GetValue("Version", 0)
@@ -604,7 +602,7 @@ Partial Public Class BrinoliaIniHelper
 					End Try
 				Next
 				daten.BRINOLIA_ResPath = daten.BRINOLIAPath & "\Resourcen"
-				daten.LetzteAnlage = regkey2.GetValue("LastANL").ToString()
+				daten.LetzteAnlage = regkey2.GetValue("LastAnl").ToString()
 				daten.FensterFrei = regkey2.GetValue("CtrlWindow").ToString
 				daten.ExTraWert = regkey2.GetValue("Scan").ToString()
 				daten.BRINOLIASubVersion = regkey2.GetValue("Version", 0)
@@ -681,7 +679,7 @@ Partial Public Class BrinoliaIniHelper
 				Next
 				daten.BRINOLIA_ResPath = daten.BRINOLIAPath & "\Resourcen"
 
-				daten.LetzteAnlage = regkey2.GetValue("LastANL").ToString()
+				daten.LetzteAnlage = regkey2.GetValue("LastAnl").ToString()
 				daten.FensterFrei = regkey2.GetValue("CtrlWindow").ToString
 				daten.ExTraWert = regkey2.GetValue("Scan").ToString()
 				daten.BRINOLIASubVersion = regkey2.GetValue("Version", 0)
@@ -756,7 +754,7 @@ Partial Public Class BrinoliaIniHelper
 					End Try
 				Next
 				daten.BRINOLIA_ResPath = daten.BRINOLIAPath & "\Resourcen"
-				daten.LetzteAnlage = regkey2.GetValue("LastANL").ToString()
+				daten.LetzteAnlage = regkey2.GetValue("LastAnl").ToString()
 				daten.FensterFrei = regkey2.GetValue("CtrlWindow").ToString
 				daten.ExTraWert = regkey2.GetValue("Scan").ToString()
 				daten.BRINOLIASubVersion = regkey2.GetValue("Version", 0)
@@ -831,7 +829,7 @@ Partial Public Class BrinoliaIniHelper
 					End Try
 				Next
 				daten.BRINOLIA_ResPath = daten.BRINOLIAPath & "\Resourcen"
-				daten.LetzteAnlage = regkey2.GetValue("LastANL").ToString()
+				daten.LetzteAnlage = regkey2.GetValue("LastAnl").ToString()
 				daten.FensterFrei = regkey2.GetValue("CtrlWindow").ToString
 				daten.ExTraWert = regkey2.GetValue("Scan").ToString()
 				daten.BRINOLIASubVersion = regkey2.GetValue("Version", 0)
@@ -907,7 +905,7 @@ Partial Public Class BrinoliaIniHelper
 					End Try
 				Next
 				daten.BRINOLIA_ResPath = daten.BRINOLIAPath & "\Resourcen"
-				daten.LetzteAnlage = regkey2.GetValue("LastANL").ToString()
+				daten.LetzteAnlage = regkey2.GetValue("LastAnl").ToString()
 				daten.FensterFrei = regkey2.GetValue("CtrlWindow").ToString
 				daten.ExTraWert = regkey2.GetValue("Scan").ToString()
 				daten.BRINOLIASubVersion = regkey2.GetValue("Version", 0)
@@ -982,7 +980,7 @@ Partial Public Class BrinoliaIniHelper
 					End Try
 				Next
 				daten.BRINOLIA_ResPath = daten.BRINOLIAPath & "\Resourcen"
-				daten.LetzteAnlage = regkey2.GetValue("LastANL").ToString()
+				daten.LetzteAnlage = regkey2.GetValue("LastAnl").ToString()
 				daten.FensterFrei = regkey2.GetValue("CtrlWindow").ToString
 				daten.ExTraWert = regkey2.GetValue("Scan").ToString()
 				daten.BRINOLIASubVersion = regkey2.GetValue("Version", 0)
@@ -1057,7 +1055,7 @@ Partial Public Class BrinoliaIniHelper
 					End Try
 				Next
 				daten.BRINOLIA_ResPath = daten.BRINOLIAPath & "\Resourcen"
-				daten.LetzteAnlage = regkey2.GetValue("LastANL").ToString()
+				daten.LetzteAnlage = regkey2.GetValue("LastAnl").ToString()
 				daten.FensterFrei = regkey2.GetValue("CtrlWindow").ToString
 				daten.ExTraWert = regkey2.GetValue("Scan").ToString()
 				daten.BRINOLIASubVersion = regkey2.GetValue("Version", 0)
@@ -1132,7 +1130,7 @@ Partial Public Class BrinoliaIniHelper
 					End Try
 				Next
 				daten.BRINOLIA_ResPath = daten.BRINOLIAPath & "\Resourcen"
-				daten.LetzteAnlage = regkey2.GetValue("LastANL").ToString()
+				daten.LetzteAnlage = regkey2.GetValue("LastAnl").ToString()
 				daten.FensterFrei = regkey2.GetValue("CtrlWindow").ToString
 				daten.ExTraWert = regkey2.GetValue("Scan").ToString()
 				daten.BRINOLIASubVersion = regkey2.GetValue("Version", 0)
@@ -1207,7 +1205,7 @@ Partial Public Class BrinoliaIniHelper
 					End Try
 				Next
 				daten.BRINOLIA_ResPath = daten.BRINOLIAPath & "\Resourcen"
-				daten.LetzteAnlage = regkey2.GetValue("LastANL").ToString
+				daten.LetzteAnlage = regkey2.GetValue("LastAnl").ToString
 				daten.FensterFrei = regkey2.GetValue("CtrlWindow").ToString
 				daten.ExTraWert = regkey2.GetValue("Scan").ToString()
 				daten.BRINOLIASubVersion = regkey2.GetValue("Version", 0)

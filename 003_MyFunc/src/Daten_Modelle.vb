@@ -221,11 +221,15 @@ Partial Public Class BrinoliaIniHelper
         ' 100 is checked as 10, so a process named "BRINOLIA10" matches.
         If _BRINOLIAVersion = 100 Then _BRINOLIAVersion = 10
         For Each P In Prozesse
-            If UCase(P.ProcessName) = ("BRINOLIA") & _BRINOLIAVersion Or UCase(P.ProcessName) = ("BRINOLIA") & _BRINOLIAVersion & ("_DEV") Or UCase(P.ProcessName) = ("BRINOLIA") & _BRINOLIAVersion & ("X64") Or UCase(P.ProcessName) = ("BRINOLIA") & _BRINOLIAVersion & ("DEV_X64") _
-             Or P.ProcessName = ("BRINOLIA") & _BRINOLIAVersion & ("Dev") Then
-                IstEEPgestartet = True
-                Exit For
-            End If
+            Try
+                If UCase(P.ProcessName) = ("BRINOLIA") & _BRINOLIAVersion Or UCase(P.ProcessName) = ("BRINOLIA") & _BRINOLIAVersion & ("_DEV") Or UCase(P.ProcessName) = ("BRINOLIA") & _BRINOLIAVersion & ("X64") Or UCase(P.ProcessName) = ("BRINOLIA") & _BRINOLIAVersion & ("DEV_X64") _
+                 Or P.ProcessName = ("BRINOLIA") & _BRINOLIAVersion & ("Dev") Then
+                    IstEEPgestartet = True
+                    Exit For
+                End If
+            Catch ex As InvalidOperationException
+                ' The process ended after the list was taken (Mono reads its name only now): pass it over.
+            End Try
         Next
     End Function
 
