@@ -52,6 +52,12 @@ Public Class MediaPlayerTests
         Assert.Equal(New IntPtr(77), Graph().Owner)
         Using Bild As Drawing.Bitmap = Player.GetCurrentImage()
             Assert.Equal(New Drawing.Size(64, 48), Bild.Size)
+            ' The stand-in's frame is black: no byte of the header in front of the pixels shows.
+            For x As Integer = 0 To 63
+                For y As Integer = 0 To 47
+                    Assert.Equal(0, Bild.GetPixel(x, y).ToArgb() And &HFFFFFF)
+                Next
+            Next
         End Using
     End Sub
 

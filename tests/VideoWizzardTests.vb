@@ -13,6 +13,14 @@ Public Module Fenster
         Return False
     End Function
 
+    ''' <summary>The colour that the screen shows at the middle of the control.</summary>
+    Public Function FarbeAufDemSchirm(Element As Control) As Integer
+        Using Bild As New Drawing.Bitmap(1, 1), Zeichner As Drawing.Graphics = Drawing.Graphics.FromImage(Bild)
+            Zeichner.CopyFromScreen(Element.PointToScreen(New Drawing.Point(Element.Width \ 2, Element.Height \ 2)), Drawing.Point.Empty, New Drawing.Size(1, 1))
+            Return Bild.GetPixel(0, 0).ToArgb()
+        End Using
+    End Function
+
     Public Sub Ziehen(Regler As TrackBar, Wert As Integer)
         Regler.Value = Wert
         GetType(TrackBar).GetMethod("OnScroll", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Regler, {EventArgs.Empty})
@@ -50,9 +58,12 @@ Public Class AuswahlTests
         Dim Player As MediaPlayer = CType(GetType(VideoWizzard.frm_Auswahl).GetProperty("player", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Auswahl), MediaPlayer)
         Assert.Equal(New String() {"Erste Schritte", "Rollmaterial"}, Auswahl.TreeView1.Nodes.Cast(Of TreeNode).Select(Function(N) N.Text).ToArray())
         Assert.Equal(MediaPlayerState.Stopped, Player.State)
+        ' Laid out once loaded, with no window manager to resize it: the volume bar beside the position bar.
+        Assert.False(Auswahl.TrackBar2.Bounds.IntersectsWith(Auswahl.TrackBar1.Bounds))
 
         Auswahl.TreeView1.SelectedNode = Auswahl.TreeView1.Nodes(0).Nodes(1).Nodes(0)
         Assert.Equal("Ein Hauptsignal setzen", Auswahl.lbl_Thema.Text)
+        Assert.True(WartenBis(Function() FarbeAufDemSchirm(Auswahl.Panel1) = Auswahl.Panel1.BackColor.ToArgb()))
         Assert.Equal(UCase(Application.StartupPath & "\Video\") & "EINFUEHRUNG.AVI", Player.MediaFile)
         Assert.Equal(MediaPlayerState.Playing, Player.State)
         Assert.Equal(3000, Auswahl.TrackBar1.Maximum)
@@ -105,6 +116,7 @@ Public Class VideoTests
         Try
             Assert.True(WartenBis(Function() Bildschirm.player.Position > TimeSpan.Zero))
             Assert.Equal(MediaPlayerState.Playing, Bildschirm.player.State)
+            Assert.True(Bildschirm.ClientRectangle.Contains(Bildschirm.RectangleToClient(Bildschirm.btn_Pause.RectangleToScreen(Bildschirm.btn_Pause.ClientRectangle))))
             Bildschirm.btn_Pause.PerformClick()
             Assert.Equal(MediaPlayerState.Paused, Bildschirm.player.State)
             Assert.True(Bildschirm.btn_weiter.Visible)
@@ -132,6 +144,10 @@ Public Class VideoTests
                                   Return Meldung IsNot Nothing
                               End Function))
         Assert.True(Bildschirm.IsDisposed)
+        ' The checks still queued by the player's position changes show no second message.
+        Dim Uhr As Stopwatch = Stopwatch.StartNew()
+        WartenBis(Function() Uhr.ElapsedMilliseconds > 300)
+        Assert.Single(Application.OpenForms.Cast(Of Form).Where(Function(F) F.Controls.Cast(Of Control).Any(Function(C) C.Text = "Das Video ist zu Ende.")))
         Assert.True(VideoWizzard.Programm.EigenerTimer.Enabled)
         Assert.Equal(700, VideoWizzard.Programm.EigenerTimer.Interval)
         ' What the timer does when it fires (the program ends) is the next test's, in a process of its own.

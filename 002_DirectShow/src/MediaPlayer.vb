@@ -445,7 +445,7 @@ Public Class MediaPlayer
             gfx.Height, _
             stride, _
             System.Drawing.Imaging.PixelFormat.Format32bppRgb, _
-            pBuffer)
+            pBuffer + gfx.Size)
         ' DIB rows are stored bottom-up, so the image is flipped vertically to be upright.
         src.RotateFlip(RotateFlipType.RotateNoneFlipY)
 

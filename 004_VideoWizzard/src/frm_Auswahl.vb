@@ -78,15 +78,15 @@ Public Class frm_Auswahl
     End Sub
 
     ''' <summary>
-    ''' The player needs Panel1's window handle, and HandleCreated runs before Load, so the player
-    ''' exists before the first selection.
+    ''' HandleCreated runs before Load, so the player exists before the first selection.
     ''' </summary>
     Private Sub frm_Auswahl_HandleCreated(sender As Object, e As EventArgs) Handles Me.HandleCreated
         player = New MediaPlayer
-        player.Handle = Panel1.Handle
     End Sub
 
     Private Sub frm_Auswahl_Load(sender As Object, e As EventArgs) Handles Me.Load
+        ' The player needs Panel1's window handle, taken once the containers that hold it have windows.
+        player.Handle = Panel1.Handle
         TreeView1.ExpandAll()
         ' Selecting the first node raises AfterSelect, which starts playback; this throws if the
         ' tree has no nodes.
@@ -94,12 +94,13 @@ Public Class frm_Auswahl
 
     End Sub
 
-    Private Sub frm_Auswahl_Resize(sender As Object, e As EventArgs) Handles Me.Resize
+    Private Sub frm_Auswahl_Resize(sender As Object, e As EventArgs) Handles Me.Resize, Me.Load
 
         ' währen eines Resize wird die SplitterDistance auf das Maximum gesetzt
         ' dadurch gibt es eine Fehlermeldung!
         ' Mono scales the form to its font inside InitializeComponent, before the docked split
-        ' containers follow; the distances are set once the window exists.
+        ' containers follow; the distances are set once the window exists, and on Load too, since
+        ' without a window manager no Resize follows the window's creation.
         If Not IsHandleCreated Then Exit Sub
 
         SplitContainer1.SplitterDistance = 300

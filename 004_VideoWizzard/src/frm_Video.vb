@@ -52,7 +52,7 @@ Public Class frm_Video
 
     End Sub
 
-    Private Sub Video_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
+    Private Sub Video_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize, Me.Load
         ' This keeps the logo panel 50 px from the right edge and 70 px from the bottom; at width
         ' 949, Left = 949 - 264 - 50 = 635.
         Me.Panel1.Left = Me.Width - Me.Panel1.Width - 50
@@ -69,9 +69,10 @@ Public Class frm_Video
 
     Public Sub player_PositionChanged(sender As Object, e As System.EventArgs) Handles player.PositionChanged
         ' BeginInvoke runs the check on the form's thread after this handler returns, so the
-        ' message, timer and Close happen there.
+        ' message, timer and Close happen there. A check still queued when the form is closed is
+        ' passed over, as Windows drops it with the window.
         BeginInvoke(Sub()
-                        If Me.player.State = DirectShow.MediaPlayerState.Stopped Then
+                        If Not IsDisposed AndAlso Me.player.State = DirectShow.MediaPlayerState.Stopped Then
                             MeldungAnzeigen(TextMeldung)
                             EigenerTimer.Interval = WarteZeit
                             EigenerTimer.Start()
