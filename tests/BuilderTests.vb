@@ -68,10 +68,11 @@ Public Class BuilderWindowTests
             Assert.Equal(B.Handle, F.HWND(2, 0, 0, 0, Form.Handle, False))
             Assert.Equal(C.Handle, F.HWND(3, 0, 0, 0, Form.Handle, False))
             Assert.Equal(B2.Handle, F.HWND(2, 2, 0, 0, Form.Handle, False))
+            Assert.Equal(B1.Handle, F.HWND(2, 1, 0, 0, Form.Handle, False))
             Assert.Equal(B3.Handle, F.HWND(9, 2, 3, 0, Form.Handle, True))
             ' Past the last child FindWindowEx gives 0, and the next step starts again at the first.
             Assert.Equal(A.Handle, F.HWND(5, 0, 0, 0, Form.Handle, False))
-            Assert.Equal(IntPtr.Zero, F.HWND(1, 0, 0, 0, Form.Handle, False))
+            Assert.Equal(A.Handle, F.HWND(1, 0, 0, 0, Form.Handle, False))
         Finally
             Form.Close()
         End Try

@@ -40,6 +40,9 @@ Public Class MyFuncModelTests
         Assert.Equal(4, M.TrackID)
         Dim L As MyFunc.Daten_LOD = M.Lod.Single()
         Assert.Equal({0, 500, 0, 0, 0, 0}, {L.AnzahlLod, L.Lod0, L.Lod1, L.Lod2, L.Lod3, L.Lod4})
+        ' A level of 0 ends the levels, even after a nonzero one.
+        L = Auswerten("LOD=1000,600,300,0,20").Lod.Single()
+        Assert.Equal({1, 600, 300, 0, 0, 0}, {L.AnzahlLod, L.Lod0, L.Lod1, L.Lod2, L.Lod3, L.Lod4})
         Assert.Empty(M.Achsen)
     End Sub
 End Class

@@ -57,6 +57,8 @@ Public Class AuswahlTests
         Assert.True(WartenBis(Function() Auswahl.lbl_Thema.Text = "Erste Schritte mit der Anlage"))
         Dim Player As MediaPlayer = CType(GetType(VideoWizzard.frm_Auswahl).GetProperty("player", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Auswahl), MediaPlayer)
         Assert.Equal(New String() {"Erste Schritte", "Rollmaterial"}, Auswahl.TreeView1.Nodes.Cast(Of TreeNode).Select(Function(N) N.Text).ToArray())
+        ' The first node is a heading without a video: the player is given no file.
+        Assert.Equal("", Player.MediaFile)
         Assert.Equal(MediaPlayerState.Stopped, Player.State)
         ' Laid out once loaded, with no window manager to resize it: the volume bar beside the position bar.
         Assert.False(Auswahl.TrackBar2.Bounds.IntersectsWith(Auswahl.TrackBar1.Bounds))
@@ -88,16 +90,19 @@ Public Class AuswahlTests
     <Fact>
     Public Sub SaveToXml_WritesATreeThatLoadFromXmlReadsBack()
         Dim Datei As String = Path.Combine(VideoOrdner, "BAUM.XML")
+        File.WriteAllText(Datei, "<Themen><Ebene1 Name=""Erste Schritte"" ICN=""2""><Ebene2 Name=""Gleise verlegen"" ICN=""1"" /><Ebene2 /></Ebene1></Themen>")
+        Dim Knoten As Func(Of TreeNodeCollection, IEnumerable(Of String)) = Nothing
+        Knoten = Function(N) N.Cast(Of TreeNode).SelectMany(Function(K) {$"{K.Name}|{K.Text}|{K.ImageIndex}"}.Concat(Knoten(K.Nodes)))
+        ' A node without Name and ICN gets no text and image 0, not its sibling's.
+        Dim Erwartet As String() = {"Ebene1|Erste Schritte|2", "Ebene2|Gleise verlegen|1", "Ebene2||0"}
         Dim Baum As New TreeView
-        Baum.Nodes.Add("Gleise").Nodes.Add("Weichen")
-        Baum.Nodes(0).Nodes.Add("Signale")
-        Baum.Nodes.Add("Zuege")
+        VideoWizzard.XmlTreeView.LoadFromXml(Datei, Baum)
+        Assert.Equal(Erwartet, Knoten(Baum.Nodes).ToArray())
         VideoWizzard.XmlTreeView.SaveToXml(Datei, Baum)
 
         Dim Gelesen As New TreeView
         VideoWizzard.XmlTreeView.LoadFromXml(Datei, Gelesen)
-        Assert.Equal(New String() {"Gleise", "Zuege"}, Gelesen.Nodes.Cast(Of TreeNode).Select(Function(N) N.Name).ToArray())
-        Assert.Equal(New String() {"Weichen", "Signale"}, Gelesen.Nodes(0).Nodes.Cast(Of TreeNode).Select(Function(N) N.Name).ToArray())
+        Assert.Equal(Erwartet, Knoten(Gelesen.Nodes).ToArray())
     End Sub
 End Class
 

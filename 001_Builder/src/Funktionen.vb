@@ -54,34 +54,35 @@ Public Class Funktionen
             Ebene4 = 0
         End If
 
-        ' Start at the first child. Each later call with the previous handle as childAfter moves
-        ' to the next sibling, so after k steps hwndN is child k+1. Example: Ebene1 = 3 gives the
-        ' third child. A zero _hwnd searches the desktop's top-level windows.
-        hwndN = FindWindowEx(_hwnd, Nothing, Nothing, Nothing)
+        ' Start before the first child: the first call, with a zero childAfter, gives the first
+        ' child, and each later call with the previous handle as childAfter moves to the next
+        ' sibling, so after k steps hwndN is child k. Example: Ebene1 = 3 gives the third child.
+        ' A zero _hwnd searches the desktop's top-level windows.
+        hwndN = IntPtr.Zero
         ' Fenster finden; Nachbarn der Fenster der gleichen Ebene suchen(gleicher Rang)
-        For ui = 1 To Ebene1 - 1
+        For ui = 1 To Ebene1
             ' A zero handle returned for a missing sibling makes the next call start again at the
             ' first child.
             hwndN = FindWindowEx(_hwnd, hwndN, Nothing, Nothing)
             'Unterfenster 1. Ebene
             hwndErgebnis = hwndN
             'Unterfenster 2. Ebene
-            If Ebene2 > 0 And ui = Ebene1 - 1 Then
-                hwndNN = FindWindowEx(hwndN, Nothing, Nothing, Nothing)
+            If Ebene2 > 0 And ui = Ebene1 Then
+                hwndNN = IntPtr.Zero
                 'mit jedem _Fenster so verfahren:  -> Unterfenster X. Ebene
-                For uii = 1 To Ebene2 - 1
+                For uii = 1 To Ebene2
                     hwndNN = FindWindowEx(hwndN, hwndNN, Nothing, Nothing)
                     hwndErgebnis = hwndNN
                     '3. Ebene
-                    If Ebene3 > 0 And uii = Ebene2 - 1 Then
-                        hwndNNN = FindWindowEx(hwndNN, Nothing, Nothing, Nothing)
-                        For uiii = 1 To Ebene3 - 1
+                    If Ebene3 > 0 And uii = Ebene2 Then
+                        hwndNNN = IntPtr.Zero
+                        For uiii = 1 To Ebene3
                             hwndNNN = FindWindowEx(hwndNN, hwndNNN, Nothing, Nothing)
                             hwndErgebnis = hwndNNN
                             '4. Ebene
-                            If Ebene4 > 0 And uiii = Ebene3 - 1 Then
-                                hwndNNNN = FindWindowEx(hwndNNN, Nothing, Nothing, Nothing)
-                                For uiv = 1 To Ebene4 - 1
+                            If Ebene4 > 0 And uiii = Ebene3 Then
+                                hwndNNNN = IntPtr.Zero
+                                For uiv = 1 To Ebene4
                                     hwndNNNN = FindWindowEx(hwndNNN, hwndNNNN, Nothing, Nothing)
                                     hwndErgebnis = hwndNNNN
                                 Next uiv

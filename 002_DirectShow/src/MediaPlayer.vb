@@ -312,8 +312,10 @@ Public Class MediaPlayer
         If File.Exists(m_MediaFile) Then
             CreateObjects()
             ' RenderFile builds the whole decoding and rendering chain for the file. A failure
-            ' HRESULT becomes an exception.
-            DsError.ThrowExceptionForHR(filterGraph2.RenderFile(m_MediaFile, Nothing))
+            ' HRESULT releases the new graph and becomes an exception.
+            Dim hr As Integer = filterGraph2.RenderFile(m_MediaFile, Nothing)
+            If hr < 0 Then Unload()
+            DsError.ThrowExceptionForHR(hr)
             Return True
         End If
 

@@ -196,10 +196,10 @@ Partial Public Class BrinoliaIniHelper
         Dim Name As String
 
         Dim result As Integer
-        Kategorie = Replace(Kategorie, "]", "")
-        Kategorie = Microsoft.VisualBasic.Left(Kategorie, Kategorie.Length - 2)
         reader.Close()
         reader.Dispose()
+        Kategorie = Replace(Kategorie, "]", "")
+        Kategorie = Microsoft.VisualBasic.Left(Kategorie, Kategorie.Length - 2)
         Dim Rueckgabewert As String = ""
 
         Dim Schluessel As String

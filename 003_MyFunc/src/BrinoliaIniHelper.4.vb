@@ -436,6 +436,8 @@ Partial Public Class BrinoliaIniHelper
         Dim L_Ergebnis As New List(Of String)
         Dim reader As New System.IO.StreamReader(Suchpfad)
         Dim MyString As String = reader.ReadLine  '***** Erste Zeile lesen
+        reader.Close()
+        reader.Dispose()
 
         MyString = Replace(MyString, "[", "")
         MyString = Replace(MyString, "]", "")
@@ -444,8 +446,6 @@ Partial Public Class BrinoliaIniHelper
         MyString = Left(MyString, MyString.Length - 3) 'Kürzen der Suchzahlen
 
 
-        reader.Close()
-        reader.Dispose()
 
         ' Reading stops at the first section without a Name, so entries after a gap are not
         ' returned.

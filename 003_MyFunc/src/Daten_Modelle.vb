@@ -83,13 +83,13 @@ Partial Public Class BrinoliaIniHelper
             ' and sum stops growing.
             If Not (ARV = FlagLod) And Not (FlagLod = 0) Then sum += 1 Else FlagLod = 0 : Null2 = 0 : Null3 = 0
 
-            If Not (FlagLod = Null2) Then
+            If Not (FlagLod = Null2) And Not (Null2 = 0) Then
                 sum += 1
             Else
                 Null2 = 0 : Null3 = 0
             End If
 
-            If Not (Null2 = Null3) Then
+            If Not (Null2 = Null3) And Not (Null3 = 0) Then
                 sum += 1
                 ' Rest is computed only when every level differs from the one before it. Example:
                 ' Lod0=1000, Lod1=600, Lod2=300, Lod3=80, Lod4=20 gives sum=3 and Rest=0.

@@ -30,7 +30,9 @@ Public Class XmlTreeView
         'create treeNode from current xmlnode
         For Each xN As XmlNode In xNode.ChildNodes
             ' A missing attribute makes the indexer return Nothing, so InnerText throws. The empty
-            ' Catch lets the node still be added.
+            ' Catch lets the node still be added, with an empty text and image index 0.
+            S = ""
+            i = 0
             Try
                 S = xN.Attributes("Name").InnerText
             Catch
@@ -63,9 +65,13 @@ Public Class XmlTreeView
     Private Shared Sub SaveNodes(ByVal xNode As XmlNode, ByVal CurrentNodes As TreeNodeCollection)
         For Each tn As TreeNode In CurrentNodes
             Debug.WriteLine(tn.Text)
-            ' Element names come from node text, so text must be a valid XML name or CreateElement
-            ' throws.
-            SaveNodes(xNode.AppendChild(xNode.OwnerDocument.CreateElement(tn.Text)), tn.Nodes)
+            ' As LoadFromXml reads them: the element name is the node's key, and the text and the
+            ' image index are its Name and ICN attributes. The key must be a valid XML name or
+            ' CreateElement throws.
+            Dim Element As XmlElement = xNode.OwnerDocument.CreateElement(tn.Name)
+            Element.SetAttribute("Name", tn.Text)
+            Element.SetAttribute("ICN", tn.ImageIndex)
+            SaveNodes(xNode.AppendChild(Element), tn.Nodes)
         Next
     End Sub
 

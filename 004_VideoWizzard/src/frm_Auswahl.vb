@@ -58,7 +58,7 @@ Public Class frm_Auswahl
             ' Datei is already upper case, so this matches any spelling of "http".
             If Datei.StartsWith("HTTP") Then
 
-            Else
+            ElseIf Datei <> "" Then
                 Panel1.Visible = True
 
                 player.MediaFile = UCase(Application.StartupPath & "\Video\") & Datei
@@ -88,8 +88,8 @@ Public Class frm_Auswahl
         ' The player needs Panel1's window handle, taken once the containers that hold it have windows.
         player.Handle = Panel1.Handle
         TreeView1.ExpandAll()
-        ' Selecting the first node raises AfterSelect, which starts playback; this throws if the
-        ' tree has no nodes.
+        ' Selecting the first node raises AfterSelect, which shows its topic and plays its video if
+        ' it has one; this throws if the tree has no nodes.
         TreeView1.SelectedNode = TreeView1.Nodes(0)
 
     End Sub
@@ -100,8 +100,9 @@ Public Class frm_Auswahl
         ' dadurch gibt es eine Fehlermeldung!
         ' Mono scales the form to its font inside InitializeComponent, before the docked split
         ' containers follow; the distances are set once the window exists, and on Load too, since
-        ' without a window manager no Resize follows the window's creation.
-        If Not IsHandleCreated Then Exit Sub
+        ' without a window manager no Resize follows the window's creation. A minimized form is
+        ' lower than the 90 pixels below, and is laid out again when it is restored.
+        If Not IsHandleCreated Or WindowState = FormWindowState.Minimized Then Exit Sub
 
         SplitContainer1.SplitterDistance = 300
 
