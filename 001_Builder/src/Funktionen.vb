@@ -122,7 +122,7 @@ Public Class Funktionen
 
         'Fall INI nicht vorhanden, Bauwerke_Tree.ini muss über BRINOLIA8 erstellt sein.
         '02.09.2010
-        Dim List As New List(Of Daten_Tree)
+        Dim Liste As New List(Of Daten_Tree)
 
         Dim TreeData As New Daten_Tree
         Dim TreePath As String 'Verzeichnis
@@ -133,10 +133,10 @@ Public Class Funktionen
         'Suche nach "Tree_"
         '02.09.10: zu häufiger Zugriff auf die INI, lesen in ein Array, Array auswerten.
         If My.Computer.FileSystem.DirectoryExists(TreePath) Then
-            Dim _Lesetiefe As Integer
+            Dim _Laenge As Integer
             Dim _Zeile As String
-            Dim _EintragSX2 As String
-            Dim _IndexEinstellungen As String
+            Dim _Schluessel As String
+            Dim _Nummer As String
             Dim _EintragGross As String
 
             DateiPfad = (TreePath & "\index.ini")
@@ -144,18 +144,18 @@ Public Class Funktionen
             ' digits up to 99 and three from 100 on.
             For si As Integer = 0 To 300
                 _Zeile = New String(" ", 1024)
-                _Lesetiefe = 0
-                _IndexEinstellungen = Format(si, "00")
-                _EintragSX2 = "File" & _IndexEinstellungen
+                _Laenge = 0
+                _Nummer = Format(si, "00")
+                _Schluessel = "File" & _Nummer
                 ' Passing Nothing as the default makes a missing key return length 0, which gives
                 ' an empty entry that the filter below drops. Values longer than 1023 characters
                 ' are cut to the buffer.
-                _Lesetiefe = GetPrivateProfileString("TreeOrder", _EintragSX2, Nothing, _Zeile, _Zeile.Length, DateiPfad)
-                _EintragGross = UCase(Microsoft.VisualBasic.Left(_Zeile, _Lesetiefe))
+                _Laenge = GetPrivateProfileString("TreeOrder", _Schluessel, Nothing, _Zeile, _Zeile.Length, DateiPfad)
+                _EintragGross = UCase(Microsoft.VisualBasic.Left(_Zeile, _Laenge))
                 ' The filter compares through UCase, so it ignores case, but names are stored with
                 ' their original case.
                 If _EintragGross <> "EMPTYLINE.INF" And _EintragGross <> "SOURCES.INF" And _EintragGross <> "" Then
-                    GefundeneTreeDateien.Add(Microsoft.VisualBasic.Left(_Zeile, _Lesetiefe))
+                    GefundeneTreeDateien.Add(Microsoft.VisualBasic.Left(_Zeile, _Laenge))
                 End If
 
             Next si
@@ -176,12 +176,12 @@ Public Class Funktionen
                 ' absent makes the constructor throw.
                 TreeData = New Daten_Tree
                 TreeData.Datei = Datei
-                List.Add(TreeData)
-                Dim _STR As System.IO.StreamReader = New System.IO.StreamReader(TreePath & "\" & Datei)
-                AktuelleRubrikStr = Replace(_STR.ReadLine, "[", "")
+                Liste.Add(TreeData)
+                Dim _Reader As System.IO.StreamReader = New System.IO.StreamReader(TreePath & "\" & Datei)
+                AktuelleRubrikStr = Replace(_Reader.ReadLine, "[", "")
                 AktuelleRubrikStr = Replace(AktuelleRubrikStr, "]", "")
 
-                _STR.Close()
+                _Reader.Close()
 
                 ' Keep the section name up to and including its last underscore. Example:
                 ' "[Bank_03]" gives "Bank_", so the probes below read Bank_00, Bank_01 and so on.
@@ -192,22 +192,22 @@ Public Class Funktionen
                 ' the scan, so numbering must run without gaps from 00.
                 For ii As Integer = 0 To 300
                     Dim _zeile2 As String = New String(" ", 1024)
-                    Dim _lesetiefe2 As Integer = 0
+                    Dim _laenge2 As Integer = 0
                     RubrikNr = Format(ii, "00")
-                    Dim _eintrag1 As String = AktuelleRubrikStr & RubrikNr
-                    _lesetiefe2 = GetPrivateProfileString(_eintrag1, "Name_GER", Nothing, _zeile2, _zeile2.Length, TreePath & "\" & Datei)
-                    Dim _eintragstr As String = Microsoft.VisualBasic.Left(_zeile2, _lesetiefe2)
+                    Dim _abschnitt As String = AktuelleRubrikStr & RubrikNr
+                    _laenge2 = GetPrivateProfileString(_abschnitt, "Name_GER", Nothing, _zeile2, _zeile2.Length, TreePath & "\" & Datei)
+                    Dim _eintragstr As String = Microsoft.VisualBasic.Left(_zeile2, _laenge2)
 
                     If _eintragstr = "" Then
                         Exit For
                     End If
                     Dim Details As New Daten_Tree_Details
                     Details.Name = _eintragstr
-                    Details.FilterSection = Lesen(_eintrag1, "FilterSection", TreePath & "\" & Datei)
-                    Details.Icons = Lesen(_eintrag1, "Icon", TreePath & "\" & Datei)
-                    Details.Types = Lesen(_eintrag1, "Types", TreePath & "\" & Datei)
+                    Details.FilterSection = Lesen(_abschnitt, "FilterSection", TreePath & "\" & Datei)
+                    Details.Icons = Lesen(_abschnitt, "Icon", TreePath & "\" & Datei)
+                    Details.Types = Lesen(_abschnitt, "Types", TreePath & "\" & Datei)
                     For sp As Integer = 1 To 300
-                        Dim _ScanPath As String = Lesen(_eintrag1, "ScanPath" & sp, TreePath & "\" & Datei)
+                        Dim _ScanPath As String = Lesen(_abschnitt, "ScanPath" & sp, TreePath & "\" & Datei)
                         If _ScanPath = "" Then Exit For
                         Details.ScanPath.Add(_ScanPath)
                     Next sp
@@ -217,7 +217,7 @@ Public Class Funktionen
             End If
 
         Next
-        Return List
+        Return Liste
 
     End Function
 
@@ -416,23 +416,21 @@ Public Class Funktionen
 #Region "Switchfunktion: sx2(Texture)"
     ' Wert aus der Config(Switches.INI) funkTextur auslesen und eintragen
     Public Function Switch_Datei_Lesen(ByVal _FileName As String, ByVal _ID As String) As List(Of String)
-        Dim _Lliste As New List(Of String)
-        Dim _Datei As String
-        _Datei = _FileName
+        Dim _Liste As New List(Of String)
         Dim schalter As String
         ' Always returns four entries, keys A to D of section SW_<_ID> in that order. A missing
         ' key gives an empty string, so each list index stays tied to its key.
         For D As Integer = 1 To 4
             schalter = ""
             Select Case D
-                Case 1 : schalter = Lesen("SW_" & _ID, "A", _Datei)
-                Case 2 : schalter = Lesen("SW_" & _ID, "B", _Datei)
-                Case 3 : schalter = Lesen("SW_" & _ID, "C", _Datei)
-                Case 4 : schalter = Lesen("SW_" & _ID, "D", _Datei)
+                Case 1 : schalter = Lesen("SW_" & _ID, "A", _FileName)
+                Case 2 : schalter = Lesen("SW_" & _ID, "B", _FileName)
+                Case 3 : schalter = Lesen("SW_" & _ID, "C", _FileName)
+                Case 4 : schalter = Lesen("SW_" & _ID, "D", _FileName)
             End Select
-            _Lliste.Add(schalter)
+            _Liste.Add(schalter)
         Next
-        Return _Lliste
+        Return _Liste
     End Function
 
 #End Region
@@ -443,21 +441,20 @@ Public Class Funktionen
     ''' stops at the first missing or empty key. List index n therefore holds the text of key Mn.
     ''' </summary>
     Public Function Language_Datei_Lesen(ByVal _FileName) As List(Of String)
-        Dim _LliSTR As New List(Of String)
-        Dim _Datei As String = _FileName
+        Dim _Liste As New List(Of String)
         Dim _Index As String = ""
-        Dim _Str As String
+        Dim _Text As String
 
         For L As Integer = 0 To 1000
             If L = 99 Then _Index = ""
             If L < 1000 Then _Index = Format(L, "000")
             If L < 100 Then _Index = Format(L, "00")
             If L < 10 Then _Index = Format(L, "0")
-            _Str = Lesen("Text", "M" & _Index, _Datei)
-            If _Str = "" Then Exit For
-            _LliSTR.Add(_Str)
+            _Text = Lesen("Text", "M" & _Index, _FileName)
+            If _Text = "" Then Exit For
+            _Liste.Add(_Text)
         Next
-        Return _LliSTR
+        Return _Liste
     End Function
 #End Region
 
@@ -466,16 +463,16 @@ Public Class Funktionen
     Public Function Lesen(ByRef _AppName As String, ByVal _Schluessel As String, ByVal _Datei As String) As String
 
         Lesen = ""
-        Dim x As Integer
+        Dim Laenge As Integer
         Dim Ergeb As String = New String(" ", 1024)
 
         ' Returns an empty string when the file, section or key is missing, because no default is
         ' passed and the copied length is then 0. Results are cut to 1023 characters by the
         ' buffer.
-        x = GetPrivateProfileString(_AppName, _Schluessel, Nothing, Ergeb, Ergeb.Length, _Datei)  ' Ini probieren
+        Laenge = GetPrivateProfileString(_AppName, _Schluessel, Nothing, Ergeb, Ergeb.Length, _Datei)  ' Ini probieren
         'INI lesen END
 
-        Lesen = Microsoft.VisualBasic.Left(Ergeb, x)
+        Lesen = Microsoft.VisualBasic.Left(Ergeb, Laenge)
     End Function
 #End Region
 End Class
