@@ -42,7 +42,7 @@ Public Class MediaPlayer
         ' Interval of 1 ms. The timer only starts in Play. Without a SynchronizingObject, Elapsed
         ' and the events raised from it run on a thread-pool thread, so UI handlers must marshal
         ' to their own thread.
-        t = New Timers.Timer(1.0)
+        positionTimer = New Timers.Timer(1.0)
     End Sub
 
     ''' <summary>Occurs when playback has been stopped.</summary>
@@ -52,18 +52,18 @@ Public Class MediaPlayer
     ''' <summary>Occurs when the time value changes.</summary>
     Event PositionChanged(ByVal sender As Object, ByVal e As EventArgs)
     ''' <summary>The Timer for the realization of the PositionChanged Event.</summary>
-    Private WithEvents t As Timers.Timer
-    Private Sub t_Elapsed(ByVal sender As Object, ByVal e As Timers.ElapsedEventArgs) Handles t.Elapsed
+    Private WithEvents positionTimer As Timers.Timer
+    Private Sub positionTimer_Elapsed(ByVal sender As Object, ByVal e As Timers.ElapsedEventArgs) Handles positionTimer.Elapsed
         ' The graph may have been released by Stop or MediaFile, so the timer halts itself instead
         ' of touching it.
-        If Not loaded Then t.Stop() : Exit Sub
+        If Not loaded Then positionTimer.Stop() : Exit Sub
         If Position >= Length Then
             If m_Loop Then
                 ' Looping seeks back to the start without stopping the graph, so playback
                 ' continues.
                 Position = New TimeSpan(0)
             Else
-                t.Stop()
+                positionTimer.Stop()
                 Me.Stop()
 
                 While loaded
@@ -141,18 +141,18 @@ Public Class MediaPlayer
     ''' <summary>Provides a value that represents the size of the currently opened movie.</summary>
     Public ReadOnly Property VideoSize() As Size
         Get
-            Dim sizeF As New Size(0, 0)
-            If Not HasVideo Then Return sizeF
+            Dim frameSize As New Size(0, 0)
+            If Not HasVideo Then Return frameSize
 
             Dim w As Integer = 0
             Dim h As Integer = 0
             basicVideo.get_VideoWidth(w)
             basicVideo.get_VideoHeight(h)
 
-            sizeF.Width = w
-            sizeF.Height = h
+            frameSize.Width = w
+            frameSize.Height = h
 
-            Return sizeF
+            Return frameSize
         End Get
     End Property
     ''' <summary>Gets the duration of the current media.</summary>
@@ -386,7 +386,7 @@ Public Class MediaPlayer
 
         SetFullscreen()
 
-        t.Start()
+        positionTimer.Start()
 
         RaiseEvent Started(Me, EventArgs.Empty)
     End Sub
@@ -395,9 +395,9 @@ Public Class MediaPlayer
         If Not loaded Then Exit Sub
         If State = MediaPlayerState.Stopped Then Exit Sub
 
-        If t.Enabled Then t.Stop()
+        If positionTimer.Enabled Then positionTimer.Stop()
 
-        While t.Enabled
+        While positionTimer.Enabled
             Thread.Sleep(1)
         End While
 
@@ -490,17 +490,17 @@ Public Class MediaPlayer
         'Setting Initial values for Final Width and Height
         _Size.Width = imgWidth
         _Size.Height = imgHeight
-        Dim imageRatio As Double = CDbl(_Size.Width) / CDbl(_Size.Height)
-        Dim maxRatio As Double = CDbl(maxWidth) / CDbl(maxHeight)
+        Dim imageRatio As Double = _Size.Width / _Size.Height
+        Dim maxRatio As Double = maxWidth / maxHeight
 
         ' Without stretch, an image that already fits keeps its own size.
         If (_Size.Width <= maxWidth AndAlso _Size.Height <= maxHeight AndAlso Not stretch) Then
             ' Do nothing
         ElseIf (imageRatio <= maxRatio) Then
-            _Size.Width = Convert.ToInt32(_Size.Width / (CDbl(_Size.Height) / CDbl(maxHeight)))
+            _Size.Width = Convert.ToInt32(_Size.Width / (_Size.Height / maxHeight))
             _Size.Height = maxHeight
         Else
-            _Size.Height = Convert.ToInt32(_Size.Height / (CDbl(_Size.Width) / CDbl(maxWidth)))
+            _Size.Height = Convert.ToInt32(_Size.Height / (_Size.Width / maxWidth))
             _Size.Width = maxWidth
         End If
 
