@@ -89,7 +89,7 @@ Partial Public Class BrinoliaIniHelper
     ''' path is always appended as the last element. If the folder is missing, the list is empty.
     ''' </summary>
     Public Function INI_Einlesen(ByVal Suchpfad As String, ByVal Index1 As Integer, ByVal Version As Integer) As List(Of String)
-        Dim Datei As String
+        Dim Nummer As String
         Dim Rueckgabeliste As New List(Of String)
         Dim Result As Integer
         ' GetPrivateProfileString returns the count of characters copied, so Left with that count
@@ -97,20 +97,18 @@ Partial Public Class BrinoliaIniHelper
         Dim strBuffer As New String(" "c, 1024)
         Dim Schlüssel As String
         Dim INIDatei As String = ""
-        Dim Datei_ As String
-        Dim read As String
+        Dim EintragGross As String
         If My.Computer.FileSystem.DirectoryExists(Suchpfad) Then
             INIDatei = Suchpfad & "\index.ini"
             For Index As Integer = 0 To 50
-                Datei = Format(Index, "00")
-                Schlüssel = "File" & Datei
-                read = "TreeOrder"
+                Nummer = Format(Index, "00")
+                Schlüssel = "File" & Nummer
 
-                Result = GetPrivateProfileString(read, Schlüssel, Nothing, strBuffer, strBuffer.Length, INIDatei)
+                Result = GetPrivateProfileString("TreeOrder", Schlüssel, Nothing, strBuffer, strBuffer.Length, INIDatei)
                 ' The uppercase form is only used for the comparison; the added entry keeps its
                 ' original case.
-                Datei_ = UCase(Microsoft.VisualBasic.Left(strBuffer, Result))
-                If Datei_ <> "EMPTYLINE.INF" And Datei_ <> "SOURCES.INF" And Datei_ <> "" Then
+                EintragGross = UCase(Microsoft.VisualBasic.Left(strBuffer, Result))
+                If EintragGross <> "EMPTYLINE.INF" And EintragGross <> "SOURCES.INF" And EintragGross <> "" Then
                     Rueckgabeliste.Add(Microsoft.VisualBasic.Left(strBuffer, Result))
                 End If
             Next
@@ -123,9 +121,7 @@ Partial Public Class BrinoliaIniHelper
     ''' </summary>
     Public Sub EintragLoeschen(ByVal sSection As String, ByVal sKeyName As String, ByVal sIniFile As String)
 
-        Dim Wert As String = Nothing
-        Dim anzahl As Integer
-        anzahl = WritePrivateProfileString(sSection, sKeyName, Wert, sIniFile)
+        WritePrivateProfileString(sSection, sKeyName, Nothing, sIniFile)
 
     End Sub
     ''' <summary>
@@ -134,10 +130,7 @@ Partial Public Class BrinoliaIniHelper
     ''' </summary>
     Public Sub AbschnittLoeschen(ByVal sSection As String, ByVal sIniFile As String)
 
-        Dim Abschnitt As String = Nothing
-        Dim Wert As String = Nothing
-        Dim anzahl As Integer
-        anzahl = WritePrivateProfileString(sSection, Abschnitt, Wert, sIniFile)
+        WritePrivateProfileString(sSection, Nothing, Nothing, sIniFile)
 
     End Sub
     ''' <summary>
@@ -147,9 +140,8 @@ Partial Public Class BrinoliaIniHelper
     ''' parts.
     ''' </summary>
     Public Function IniModellLesen_Beschreibung(ByVal Pfad As String) As String
-        Dim EintragsName As String = "-##-"
+        Dim Trenner As String = "-##-"
         Dim result As Integer
-        Dim INI_Datei As String = ""
         Dim Arr(5) As String
 
         Dim strBuffer As New String(" "c, 1024)
@@ -167,7 +159,7 @@ Partial Public Class BrinoliaIniHelper
         Arr(4) = Microsoft.VisualBasic.Left(strBuffer, result)
         result = GetPrivateProfileString("FileInfo", "Deployment_End", Nothing, strBuffer, strBuffer.Length, Pfad)
         Arr(5) = Microsoft.VisualBasic.Left(strBuffer, result)
-        Return Arr(0) & EintragsName & Arr(1) & EintragsName & Arr(2) & EintragsName & Arr(3) & EintragsName & Arr(4) & EintragsName & Arr(5) & EintragsName & Pfad
+        Return Arr(0) & Trenner & Arr(1) & Trenner & Arr(2) & Trenner & Arr(3) & Trenner & Arr(4) & Trenner & Arr(5) & Trenner & Pfad
     End Function
 
     ''' <summary>
@@ -176,7 +168,6 @@ Partial Public Class BrinoliaIniHelper
     Public Sub INF_Schreiben_Einzeln_Wert(ByVal SuchPfad As String, ByVal Key_Name As String, ByVal Eintrag_Name As String, ByVal Eintrag_Wert As String, ByVal Zahl As Boolean)
         Dim ErgebniszahlGesamt As Integer
         Dim Wert As String
-        Dim KeyNamAngepasst As String = ""
         If Zahl Then
             ErgebniszahlGesamt = WritePrivateProfileString(Key_Name, Eintrag_Name, Eintrag_Wert, SuchPfad)
         Else
@@ -203,29 +194,29 @@ Partial Public Class BrinoliaIniHelper
         Dim Rueckgabewert As String = ""
 
         Dim Schluessel As String
-        Dim read As String
+        Dim Abschnitt As String
         Dim strBuffer As New String(" "c, 1024)
         ' Slots start at 1. From 100 on the suffix grows to three digits, e.g. "Abc_100".
         For index As Integer = 1 To 3000
             Schluessel = Format(index, "00")
-            read = Kategorie & Schluessel
+            Abschnitt = Kategorie & Schluessel
 
-            result = GetPrivateProfileString(read, "Name_GER", Nothing, strBuffer, strBuffer.Length, INF_Datei_Pfad)
+            result = GetPrivateProfileString(Abschnitt, "Name_GER", Nothing, strBuffer, strBuffer.Length, INF_Datei_Pfad)
             Name = Microsoft.VisualBasic.Left(strBuffer, result)
             If Name <> "" Then
 
             Else
-                result = WritePrivateProfileString(read, "Name_ENG", """" & UnterKategorie & """", INF_Datei_Pfad)
-                result = WritePrivateProfileString(read, "Name_GER", """" & UnterKategorie & """", INF_Datei_Pfad)
-                result = WritePrivateProfileString(read, "Name_FRA", """" & UnterKategorie & """", INF_Datei_Pfad)
-                result = WritePrivateProfileString(read, "Name_POL", """" & UnterKategorie & """", INF_Datei_Pfad)
+                result = WritePrivateProfileString(Abschnitt, "Name_ENG", """" & UnterKategorie & """", INF_Datei_Pfad)
+                result = WritePrivateProfileString(Abschnitt, "Name_GER", """" & UnterKategorie & """", INF_Datei_Pfad)
+                result = WritePrivateProfileString(Abschnitt, "Name_FRA", """" & UnterKategorie & """", INF_Datei_Pfad)
+                result = WritePrivateProfileString(Abschnitt, "Name_POL", """" & UnterKategorie & """", INF_Datei_Pfad)
                 ' Each new section's FilterSection points back to its own name. Names are quoted,
                 ' while Types is written unquoted.
-                result = WritePrivateProfileString(read, "FilterSection", """" & read & """", INF_Datei_Pfad)
+                result = WritePrivateProfileString(Abschnitt, "FilterSection", """" & Abschnitt & """", INF_Datei_Pfad)
                 If _TypeWert <> "" Then
-                    result = WritePrivateProfileString(read, "Types", _TypeWert, INF_Datei_Pfad)
+                    result = WritePrivateProfileString(Abschnitt, "Types", _TypeWert, INF_Datei_Pfad)
                 End If
-                Rueckgabewert = read
+                Rueckgabewert = Abschnitt
                 Exit For
             End If
         Next
@@ -277,17 +268,16 @@ Partial Public Class BrinoliaIniHelper
         Kategorie = Replace(Kategorie, "]", "")
         reader.Close()
         reader.Dispose()
-        Dim läng As Integer = Kategorie.Length
-        Kategorie = Microsoft.VisualBasic.Left(Kategorie, läng - 2)
+        Kategorie = Microsoft.VisualBasic.Left(Kategorie, Kategorie.Length - 2)
         Dim FilterBereich As String = ""
-        Dim read As String = ""
+        Dim Abschnitt As String = ""
         Dim Schluessel As String
         For index As Integer = 0 To 99
             Schluessel = Format(index, "00")
 
-            read = Kategorie & Schluessel
+            Abschnitt = Kategorie & Schluessel
 
-            result = GetPrivateProfileString(read, "FilterSection", Nothing, strBuffer, strBuffer.Length, INF_Datei_Pfad)
+            result = GetPrivateProfileString(Abschnitt, "FilterSection", Nothing, strBuffer, strBuffer.Length, INF_Datei_Pfad)
             FilterBereich = Microsoft.VisualBasic.Left(strBuffer, result)
             If FilterBereich = FilterSection Then
                 Exit For
@@ -310,7 +300,6 @@ Partial Public Class BrinoliaIniHelper
         INF_DateiPfad = Replace(UCase(INF_DateiPfad), ".3DM", ".INI")
         Dim EintragsName As String = "Description_GER"
         Dim result As Integer
-        Dim strBuffer As New String(" "c, 1024)
         result = WritePrivateProfileString("FileInfo", EintragsName, """" & Inhalt & """", INF_DateiPfad)
         Return "Ok"
     End Function
@@ -321,8 +310,7 @@ Partial Public Class BrinoliaIniHelper
     ''' </summary>
     Public Function INF_Icon_Lesen(ByVal Suchpfad As String, ByVal UeberschriftEintrag As String) As String
         Dim Rueckgabe As String = ""
-        Dim EintragsName As String = "-#-"
-        Dim INF_Datei As String = ""
+        Dim Kategorie As String = ""
         If Suchpfad.EndsWith("CDIn") Then
             Rueckgabe = "CDIn"
         End If
@@ -330,20 +318,15 @@ Partial Public Class BrinoliaIniHelper
             Rueckgabe = "CDOut"
         End If
         If System.IO.File.Exists(Suchpfad) Then
-            Dim Array() As String
-            Array = New String(30) {}
-            Dim Datei As String = ""
             Dim reader As New IO.StreamReader(Suchpfad)
-            INF_Datei = Replace(reader.ReadLine, "[", "")
-            INF_Datei = Replace(INF_Datei, "]", "")
+            Kategorie = Replace(reader.ReadLine, "[", "")
+            Kategorie = Replace(Kategorie, "]", "")
             reader.Close()
             reader.Dispose()
-            Dim Datei_ As String
             Dim strBuffer As New String(" "c, 1024)
             Dim Ergebniszahl As Integer = 0
-            Ergebniszahl = GetPrivateProfileString(INF_Datei, "Icon", Nothing, strBuffer, strBuffer.Length, Suchpfad)
-            Datei_ = Microsoft.VisualBasic.Left(strBuffer, Ergebniszahl)
-            Rueckgabe = Datei_
+            Ergebniszahl = GetPrivateProfileString(Kategorie, "Icon", Nothing, strBuffer, strBuffer.Length, Suchpfad)
+            Rueckgabe = Microsoft.VisualBasic.Left(strBuffer, Ergebniszahl)
         End If
         Return Rueckgabe
     End Function
@@ -355,8 +338,8 @@ Partial Public Class BrinoliaIniHelper
     Public Function DateiVerschieben(ByVal DateiUNP As String) As Boolean
         Dim DateiAlt As String = Replace(UCase(DateiUNP), ".UNP", "")
         Dim Rueckgabe As Boolean = False
-        Dim DateiUNP_Zeit As Date
         Dim DateiAlt_Zeit As Date
+        Dim DateiUNP_Zeit As Date
         If System.IO.File.Exists(DateiAlt) Then
             Rueckgabe = True
         Else
@@ -364,8 +347,8 @@ Partial Public Class BrinoliaIniHelper
         End If
         ' For a missing file GetCreationTime does not throw; it returns the default 1601
         ' timestamp.
-        DateiAlt_Zeit = System.IO.File.GetCreationTime(DateiUNP)
-        DateiUNP_Zeit = IO.File.GetCreationTime(DateiAlt)
+        DateiUNP_Zeit = System.IO.File.GetCreationTime(DateiUNP)
+        DateiAlt_Zeit = IO.File.GetCreationTime(DateiAlt)
         Dim IniUNP As String = Replace(UCase(DateiUNP), ".3DM", ".INI")
         Dim iniAlt As String = Replace(UCase(DateiAlt), ".3DM", ".INI")
         If Rueckgabe Then
@@ -380,7 +363,7 @@ Partial Public Class BrinoliaIniHelper
             End If
             ' The model file itself moves only when this comparison holds; the .INI above always
             ' moves.
-            If DateiUNP_Zeit < DateiAlt_Zeit Then
+            If DateiAlt_Zeit < DateiUNP_Zeit Then
 
                 If Not System.IO.File.Exists(DateiAlt) Then
                     System.IO.File.Move(DateiUNP, DateiAlt)
@@ -397,7 +380,7 @@ Partial Public Class BrinoliaIniHelper
                 System.IO.File.Copy(IniUNP, iniAlt, True)
                 System.IO.File.Delete(IniUNP)
             End If
-            If DateiUNP_Zeit < DateiAlt_Zeit Then
+            If DateiAlt_Zeit < DateiUNP_Zeit Then
 
                 If Not System.IO.File.Exists(DateiAlt) Then
                     System.IO.File.Move(DateiUNP, DateiAlt)
@@ -419,13 +402,11 @@ Partial Public Class BrinoliaIniHelper
     Public Function INF_Lesen(ByVal Suchpfad As String, ByVal Sprache As String) As List(Of String)
 
         Dim Rueckgabeliste As New List(Of String)
-        Dim Datei As String
-        Dim strResult As Integer
+        Dim Ergebniszahl As Integer
 
         Dim strBuffer As New String(" "c, 1024)
-        Datei = ""
 
-        Dim INF_Datei As String = ""
+        Dim Kategorie As String = ""
         If Suchpfad.EndsWith("CDIn") Then
             Rueckgabeliste.Add("CDIn")
         End If
@@ -437,25 +418,25 @@ Partial Public Class BrinoliaIniHelper
             Dim Schluessel As String = ""
 
             Dim reader As New IO.StreamReader(Suchpfad)
-            INF_Datei = Replace(reader.ReadLine, "[", "")
-            INF_Datei = Replace(INF_Datei, "]", "")
+            Kategorie = Replace(reader.ReadLine, "[", "")
+            Kategorie = Replace(Kategorie, "]", "")
             reader.Close()
             reader.Dispose()
             If Sprache = "GER" Then
-                strResult = GetPrivateProfileString(INF_Datei, "Name_GER", Nothing, strBuffer, strBuffer.Length, Suchpfad)
+                Ergebniszahl = GetPrivateProfileString(Kategorie, "Name_GER", Nothing, strBuffer, strBuffer.Length, Suchpfad)
             Else
-                strResult = GetPrivateProfileString(INF_Datei, "Name_ENG", Nothing, strBuffer, strBuffer.Length, Suchpfad)
+                Ergebniszahl = GetPrivateProfileString(Kategorie, "Name_ENG", Nothing, strBuffer, strBuffer.Length, Suchpfad)
             End If
 
 
-            Rueckgabeliste.Add(Microsoft.VisualBasic.Left(strBuffer, strResult))
-            Dim Läng As Integer = INF_Datei.Length
+            Rueckgabeliste.Add(Microsoft.VisualBasic.Left(strBuffer, Ergebniszahl))
+            Dim Läng As Integer = Kategorie.Length
             If Suchpfad.Contains("creator_model.inf") Or Suchpfad.Contains("creator_original.inf") Then
-                INF_Datei = Microsoft.VisualBasic.Left(INF_Datei, Läng - 3)
+                Kategorie = Microsoft.VisualBasic.Left(Kategorie, Läng - 3)
             Else
-                INF_Datei = Microsoft.VisualBasic.Left(INF_Datei, Läng - 2)
+                Kategorie = Microsoft.VisualBasic.Left(Kategorie, Läng - 2)
             End If
-            Dim read As String
+            Dim Abschnitt As String
             For index As Integer = 1 To 3000
                 If Suchpfad.Contains("creator_model.inf") Or Suchpfad.Contains("creator_original.inf") Then
                     Schluessel = Format(index, "000")
@@ -463,22 +444,22 @@ Partial Public Class BrinoliaIniHelper
                     Schluessel = Format(index, "00")
                 End If
 
-                read = INF_Datei & Schluessel
+                Abschnitt = Kategorie & Schluessel
                 If Suchpfad.Contains("creator_model.inf") Or Suchpfad.Contains("creator_original.inf") Then
-                    strResult = GetPrivateProfileString(read, "Name", Nothing, strBuffer, strBuffer.Length, Suchpfad)
+                    Ergebniszahl = GetPrivateProfileString(Abschnitt, "Name", Nothing, strBuffer, strBuffer.Length, Suchpfad)
                 Else
                     If Sprache = "GER" Then
-                        strResult = GetPrivateProfileString(read, "Name_GER", Nothing, strBuffer, strBuffer.Length, Suchpfad)
+                        Ergebniszahl = GetPrivateProfileString(Abschnitt, "Name_GER", Nothing, strBuffer, strBuffer.Length, Suchpfad)
                     Else
-                        strResult = GetPrivateProfileString(read, "Name_ENG", Nothing, strBuffer, strBuffer.Length, Suchpfad)
+                        Ergebniszahl = GetPrivateProfileString(Abschnitt, "Name_ENG", Nothing, strBuffer, strBuffer.Length, Suchpfad)
                     End If
                 End If
                 ' A zero count, from a missing key or an empty value, ends the scan. The prefix is
                 ' appended as the closing element so callers can rebuild section names.
-                If strResult > 0 Then
-                    Rueckgabeliste.Add(Microsoft.VisualBasic.Left(strBuffer, strResult))
+                If Ergebniszahl > 0 Then
+                    Rueckgabeliste.Add(Microsoft.VisualBasic.Left(strBuffer, Ergebniszahl))
                 Else
-                    Rueckgabeliste.Add(INF_Datei)
+                    Rueckgabeliste.Add(Kategorie)
                     Exit For
                 End If
             Next
@@ -493,13 +474,11 @@ Partial Public Class BrinoliaIniHelper
     Public Function INF_Lesen_Komplett(ByVal Suchpfad As String, ByVal Sprache As String) As List(Of String)
 
         Dim Rueckgabeliste As New List(Of String)
-        Dim Datei As String
-        Dim strResult As Integer
+        Dim Ergebniszahl As Integer
 
         Dim strBuffer As New String(" "c, 1024)
-        Datei = ""
 
-        Dim INF_Datei As String = ""
+        Dim Kategorie As String = ""
         If Suchpfad.EndsWith("CDIn") Then
             Rueckgabeliste.Add("CDIn")
         End If
@@ -509,32 +488,32 @@ Partial Public Class BrinoliaIniHelper
 
         If System.IO.File.Exists(Suchpfad) Then
             Dim Schluessel As String = ""
-            Dim read As String = ""
+            Dim Abschnitt As String = ""
             Dim reader As New IO.StreamReader(Suchpfad)
-            INF_Datei = Replace(reader.ReadLine, "[", "")
-            INF_Datei = Replace(INF_Datei, "]", "")
+            Kategorie = Replace(reader.ReadLine, "[", "")
+            Kategorie = Replace(Kategorie, "]", "")
             Dim Teiler() As String
-            Teiler = Split(INF_Datei, "_")
+            Teiler = Split(Kategorie, "_")
 
             reader.Close()
             reader.Dispose()
-            Rueckgabeliste.Add(INF_Datei)
+            Rueckgabeliste.Add(Kategorie)
             Rueckgabeliste.Add(Teiler(0))
             Rueckgabeliste.Add(Teiler(1))
 
             If Sprache = "GER" Then
-                strResult = GetPrivateProfileString(INF_Datei, "Name_GER", Nothing, strBuffer, strBuffer.Length, Suchpfad)
+                Ergebniszahl = GetPrivateProfileString(Kategorie, "Name_GER", Nothing, strBuffer, strBuffer.Length, Suchpfad)
             Else
-                strResult = GetPrivateProfileString(INF_Datei, "Name_ENG", Nothing, strBuffer, strBuffer.Length, Suchpfad)
+                Ergebniszahl = GetPrivateProfileString(Kategorie, "Name_ENG", Nothing, strBuffer, strBuffer.Length, Suchpfad)
             End If
 
 
-            Rueckgabeliste.Add(Microsoft.VisualBasic.Left(strBuffer, strResult))
-            Dim Läng As Integer = INF_Datei.Length
+            Rueckgabeliste.Add(Microsoft.VisualBasic.Left(strBuffer, Ergebniszahl))
+            Dim Läng As Integer = Kategorie.Length
             If Suchpfad.Contains("creator_model.inf") Or Suchpfad.Contains("creator_original.inf") Then
-                INF_Datei = Microsoft.VisualBasic.Left(INF_Datei, Läng - 3)
+                Kategorie = Microsoft.VisualBasic.Left(Kategorie, Läng - 3)
             Else
-                INF_Datei = Microsoft.VisualBasic.Left(INF_Datei, Läng - 2)
+                Kategorie = Microsoft.VisualBasic.Left(Kategorie, Läng - 2)
             End If
             For index As Integer = 1 To 3000
                 If Suchpfad.Contains("creator_model.inf") Or Suchpfad.Contains("creator_original.inf") Then
@@ -543,20 +522,20 @@ Partial Public Class BrinoliaIniHelper
                     Schluessel = Format(index, "00")
                 End If
 
-                read = INF_Datei & Schluessel
+                Abschnitt = Kategorie & Schluessel
                 If Suchpfad.Contains("creator_model.inf") Or Suchpfad.Contains("creator_original.inf") Then
-                    strResult = GetPrivateProfileString(read, "Name", Nothing, strBuffer, strBuffer.Length, Suchpfad)
+                    Ergebniszahl = GetPrivateProfileString(Abschnitt, "Name", Nothing, strBuffer, strBuffer.Length, Suchpfad)
                 Else
                     If Sprache = "de-DE" Then
-                        strResult = GetPrivateProfileString(read, "Name_GER", Nothing, strBuffer, strBuffer.Length, Suchpfad)
+                        Ergebniszahl = GetPrivateProfileString(Abschnitt, "Name_GER", Nothing, strBuffer, strBuffer.Length, Suchpfad)
                     Else
-                        strResult = GetPrivateProfileString(read, "Name_ENG", Nothing, strBuffer, strBuffer.Length, Suchpfad)
+                        Ergebniszahl = GetPrivateProfileString(Abschnitt, "Name_ENG", Nothing, strBuffer, strBuffer.Length, Suchpfad)
                     End If
                 End If
-                If strResult > 0 Then
-                    Rueckgabeliste.Add(Microsoft.VisualBasic.Left(strBuffer, strResult))
+                If Ergebniszahl > 0 Then
+                    Rueckgabeliste.Add(Microsoft.VisualBasic.Left(strBuffer, Ergebniszahl))
                 Else
-                    Rueckgabeliste.Add(INF_Datei)
+                    Rueckgabeliste.Add(Kategorie)
                     Exit For
                 End If
             Next
@@ -571,36 +550,32 @@ Partial Public Class BrinoliaIniHelper
     Public Function INF_Lesen_Einzelnen_Wert(ByVal Suchpfad As String, ByVal Schluessel_Nr As Integer, ByVal Key_Name As String, ByVal Eintrag_Name As String, ByVal Header As Boolean) As List(Of String)
 
         Dim Rueckgabeliste As New List(Of String)
-        Dim Datei As String
 
         Dim strBuffer As New String(" "c, 1024)
         Dim Ergebniszahl As Integer = 0
-        Datei = ""
 
-        Dim INF_Datei As String = ""
+        Dim Kategorie As String = ""
 
 
         If System.IO.File.Exists(Suchpfad) Then
             Dim Schluessel As String = ""
 
             If Header Then
-                Dim Schluessel_2 As String = ""
-                Dim Datei_1, Datei_2 As String
+                Dim Praefix, Rest As String
                 Dim Reader As New IO.StreamReader(Suchpfad)
-                INF_Datei = Replace(Reader.ReadLine, "[", "")
-                INF_Datei = Replace(INF_Datei, "]", "")
-                Dim Arr() As String = Split(INF_Datei, "_")
+                Kategorie = Replace(Reader.ReadLine, "[", "")
+                Kategorie = Replace(Kategorie, "]", "")
                 Reader.Close()
                 Reader.Dispose()
-                Dim Anzahl As Integer
-                ' InStrRev is 1-based and returns 0 when there is no "_", so Datei_1 is then ""
-                ' and Datei_2 is the whole header.
-                Anzahl = InStrRev(INF_Datei, "_")
-                Datei_1 = Microsoft.VisualBasic.Left(INF_Datei, Anzahl)
-                Datei_2 = Mid(INF_Datei, Anzahl + 1)
-                Rueckgabeliste.Add(INF_Datei)
-                Rueckgabeliste.Add(Datei_1)
-                Rueckgabeliste.Add(Datei_2)
+                Dim Position As Integer
+                ' InStrRev is 1-based and returns 0 when there is no "_", so Praefix is then ""
+                ' and Rest is the whole header.
+                Position = InStrRev(Kategorie, "_")
+                Praefix = Microsoft.VisualBasic.Left(Kategorie, Position)
+                Rest = Mid(Kategorie, Position + 1)
+                Rueckgabeliste.Add(Kategorie)
+                Rueckgabeliste.Add(Praefix)
+                Rueckgabeliste.Add(Rest)
 
 
                 Return Rueckgabeliste
@@ -609,9 +584,8 @@ Partial Public Class BrinoliaIniHelper
             Schluessel = Format(Schluessel_Nr, "00")
 
             If Not Eintrag_Name.Contains("ScanPath") Then
-                Dim ZeilePointerNeu1 As String = Key_Name & Schluessel
-                Dim ZeileNeuAbschnitt As String = Eintrag_Name
-                Ergebniszahl = GetPrivateProfileString(ZeilePointerNeu1, ZeileNeuAbschnitt, Nothing, strBuffer, strBuffer.Length, Suchpfad)
+                Dim Abschnitt As String = Key_Name & Schluessel
+                Ergebniszahl = GetPrivateProfileString(Abschnitt, Eintrag_Name, Nothing, strBuffer, strBuffer.Length, Suchpfad)
 
                 ' Values are split on commas. A missing key still yields one empty item, because
                 ' Split of "" returns a single empty element.
@@ -624,9 +598,9 @@ Partial Public Class BrinoliaIniHelper
                 ' ScanPath entries are read as ScanPath1 to ScanPath30, and empty ones are
                 ' skipped.
                 For Index As Integer = 1 To 30
-                    Dim ZeilePointerNeu1 As String = Key_Name & Schluessel
-                    Dim ZeileNeuAbschnitt As String = Eintrag_Name & Index
-                    Ergebniszahl = GetPrivateProfileString(ZeilePointerNeu1, ZeileNeuAbschnitt, Nothing, strBuffer, strBuffer.Length, Suchpfad)
+                    Dim Abschnitt As String = Key_Name & Schluessel
+                    Dim Eintrag As String = Eintrag_Name & Index
+                    Ergebniszahl = GetPrivateProfileString(Abschnitt, Eintrag, Nothing, strBuffer, strBuffer.Length, Suchpfad)
                     If Ergebniszahl > 0 Then
                         Rueckgabeliste.Add(Microsoft.VisualBasic.Left(strBuffer, Ergebniszahl))
                     End If
@@ -674,47 +648,47 @@ Partial Public Class BrinoliaIniHelper
         For Each Zeile As String In Daten
             If Zeile.Contains("�") Or Zeile.Contains("°") Then
                 ' Index 0 is sName and index 1 is sPath, split on the "--##--" joiner used above.
-                Dim Vergleich As String() = Split(Zeile, "--##--")
-                Dim Abfrage_1 As String = Nothing
-                If Vergleich(0).Contains("_HD(GK3)") Then
-                    Dim Original_Dateiname As String = Vergleich(1)
-                    Dim DateinamenNeuIni As String = Replace(UCase(Vergleich(1)), ".3DM", ".INI")
-                    Vergleich(1) = Replace(Vergleich(1), "�", "ü")
+                Dim Teile As String() = Split(Zeile, "--##--")
+                Dim ModellName As String = Nothing
+                If Teile(0).Contains("_HD(GK3)") Then
+                    Dim Original_Dateiname As String = Teile(1)
+                    Dim DateinamenNeuIni As String = Replace(UCase(Teile(1)), ".3DM", ".INI")
+                    Teile(1) = Replace(Teile(1), "�", "ü")
 
-                    If System.IO.File.Exists(ResourcenPfad & Vergleich(1)) Then
-                        Abfrage_1 = IniModellLesen(ResourcenPfad & Vergleich(1))
+                    If System.IO.File.Exists(ResourcenPfad & Teile(1)) Then
+                        ModellName = IniModellLesen(ResourcenPfad & Teile(1))
                     End If
-                    If System.IO.File.Exists(ResourcenPfad & ".unp" & Vergleich(1)) Then
-                        Abfrage_1 = IniModellLesen(ResourcenPfad & ".unp" & Vergleich(1))
+                    If System.IO.File.Exists(ResourcenPfad & ".unp" & Teile(1)) Then
+                        ModellName = IniModellLesen(ResourcenPfad & ".unp" & Teile(1))
                     End If
 
                     ' LIKE treats "_" and "%" in the path as wildcards, and SQLite's LIKE ignores
                     ' ASCII case, so this can match more than one row.
                     db_command.CommandText = "UPDATE DB_KAT SET sPath = @Wert WHERE sPath LIKE @Pfad"
                     db_command.Parameters.Clear()
-                    db_command.Parameters.AddWithValue("@Wert", Vergleich(1))
+                    db_command.Parameters.AddWithValue("@Wert", Teile(1))
                     db_command.Parameters.AddWithValue("@Pfad", Original_Dateiname)
                     db_command.ExecuteNonQuery()
                     db_command.CommandText = "UPDATE DB_KAT SET sbPfad = @Wert WHERE sPath LIKE @Pfad"
                     db_command.Parameters.Clear()
                     db_command.Parameters.AddWithValue("@Wert", DateinamenNeuIni)
-                    db_command.Parameters.AddWithValue("@Pfad", Vergleich(1))
+                    db_command.Parameters.AddWithValue("@Pfad", Teile(1))
                     db_command.ExecuteNonQuery()
                 End If
-                If System.IO.File.Exists(ResourcenPfad & Vergleich(1)) Then
-                    Abfrage_1 = IniModellLesen(ResourcenPfad & Vergleich(1))
+                If System.IO.File.Exists(ResourcenPfad & Teile(1)) Then
+                    ModellName = IniModellLesen(ResourcenPfad & Teile(1))
                 End If
-                If System.IO.File.Exists(ResourcenPfad & ".unp" & Vergleich(1)) Then
-                    Abfrage_1 = IniModellLesen(ResourcenPfad & ".unp" & Vergleich(1))
+                If System.IO.File.Exists(ResourcenPfad & ".unp" & Teile(1)) Then
+                    ModellName = IniModellLesen(ResourcenPfad & ".unp" & Teile(1))
                 End If
 
                 ' In VB a Nothing string compares equal to "", so an empty name read from the .INI
                 ' also skips the update.
-                If Abfrage_1 <> Nothing Then
+                If ModellName <> Nothing Then
                     db_command.CommandText = "UPDATE DB_KAT SET sName = @Wert WHERE sPath LIKE @Pfad"
                     db_command.Parameters.Clear()
-                    db_command.Parameters.AddWithValue("@Wert", Abfrage_1)
-                    db_command.Parameters.AddWithValue("@Pfad", Vergleich(1))
+                    db_command.Parameters.AddWithValue("@Wert", ModellName)
+                    db_command.Parameters.AddWithValue("@Pfad", Teile(1))
                     db_command.ExecuteNonQuery()
                 End If
             End If

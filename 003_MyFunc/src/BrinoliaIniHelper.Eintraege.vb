@@ -2,7 +2,6 @@ Partial Public Class BrinoliaIniHelper
 
     Private Function IniModellLesen(ByVal Pfad As String) As String
 
-        Dim MyString As String = ""
         Dim RetVal As String
         Dim Länge As Integer
         ' The buffer holds 1024 characters, so longer values come back cut short. The API returns
@@ -13,87 +12,85 @@ Partial Public Class BrinoliaIniHelper
         Pfad = Replace(UCase(Pfad), ".3DM", ".INI")
 
         Länge = GetPrivateProfileString("FileInfo", "Name_Ger", vbNullString, RetVal, RetVal.Length, Pfad)
-        MyString = Left(RetVal, Länge)
-
-        Return MyString
+        Return Left(RetVal, Länge)
 
     End Function
 
     Public Function HeaderLesen(ByVal Suchpfad As String) As String
         Dim RetVal As String
         Dim Länge As Integer
-        Dim MyINI As String = ""
-        Dim Section2 As String
+        Dim Rueckgabe As String = ""
+        Dim Abschnitt As String
         Dim ZusammenFügen As String = "-#-"
-        Dim MyString As String
+        Dim Kategorie As String
         Dim Unterkategorie(30) As String
-        Dim Dateiname As String
-        Section2 = ""
+        Dim HauptName As String
+        Abschnitt = ""
 
         Dim reader As New System.IO.StreamReader(Suchpfad)
 
-        MyString = reader.ReadLine  '***** Erste Zeile lesen
-        MyString = Replace(MyString, "[", "")
-        MyString = Replace(MyString, "]", "")
+        Kategorie = reader.ReadLine  '***** Erste Zeile lesen
+        Kategorie = Replace(Kategorie, "[", "")
+        Kategorie = Replace(Kategorie, "]", "")
         reader.Close()
         reader.Dispose()
 
         RetVal = New String(Chr(32), 1024)
         Länge = 0
 
-        Länge = GetPrivateProfileString(MyString, "Name_GER", vbNullString, RetVal, RetVal.Length, Suchpfad)
-        Dateiname = Left(RetVal, Länge)
-        Länge = MyString.Length
+        Länge = GetPrivateProfileString(Kategorie, "Name_GER", vbNullString, RetVal, RetVal.Length, Suchpfad)
+        HauptName = Left(RetVal, Länge)
+        Länge = Kategorie.Length
         ' The first line must be a section header whose name ends in two digits. Cutting them off
         ' leaves the prefix, so "[Gebaeude_00]" becomes "Gebaeude_" and the loop below probes
         ' "Gebaeude_01" to "Gebaeude_30". A first line shorter than two characters makes Left
         ' throw.
-        MyString = Left(MyString, Länge - 2)
+        Kategorie = Left(Kategorie, Länge - 2)
 
-        Dim z As String
+        Dim Nummer As String
         For i As Integer = 1 To 30
-            z = Format(i, "00")
-            Section2 = MyString & z
-            Länge = GetPrivateProfileString(Section2, "Name_Ger", vbNullString, RetVal, RetVal.Length, Suchpfad)
+            Nummer = Format(i, "00")
+            Abschnitt = Kategorie & Nummer
+            Länge = GetPrivateProfileString(Abschnitt, "Name_Ger", vbNullString, RetVal, RetVal.Length, Suchpfad)
             Unterkategorie(i - 1) = Left(RetVal, Länge)
         Next
 
         ' Only slot 01 decides. When it exists, the result is "Name-#-Prefix", and callers split
         ' it on "-#-" to get the prefix back.
         If Not Unterkategorie(0) = "" Then
-            MyINI = Dateiname & ZusammenFügen & MyString
+            Rueckgabe = HauptName & ZusammenFügen & Kategorie
         Else
-            MyINI = Dateiname
+            Rueckgabe = HauptName
         End If
 
-        Return MyINI
+        Return Rueckgabe
     End Function
 
     Public Function INF_Eintrag_Aendern(ByVal INF_DateiPfad As String, ByVal INF_Datei As String, ByVal NeuerWert As String, ByVal IniEbene As Integer, ByVal AlterWert As String, ByVal Sprache As String) As String
 
         Dim reader As New System.IO.StreamReader(INF_DateiPfad)
-        Dim Pfad As String = reader.ReadLine
+        Dim Kategorie As String = reader.ReadLine
         Dim Länge As Integer
         Dim GefundeneSection As String
-        Dim PfadErkennung As String
+        Dim RetVal As String
 
-        Pfad = Replace(Pfad, "[", "")
-        Pfad = Replace(Pfad, "]", "")
+        Kategorie = Replace(Kategorie, "[", "")
+        Kategorie = Replace(Kategorie, "]", "")
 
         ' The reader opens the file with read-only sharing, so it has to be closed before the
         ' profile API writes to the same file.
         reader.Close()
         reader.Dispose()
 
-        Länge = Pfad.Length
-        Pfad = Left(Pfad, Länge - 2)
+        Länge = Kategorie.Length
+        Kategorie = Left(Kategorie, Länge - 2)
         GefundeneSection = ""
-        PfadErkennung = New String(Chr(32), 1024)
+        RetVal = New String(Chr(32), 1024)
         Länge = 0
 
         If IniEbene = 1 Then 'Schreiben in die Hauptebene Erster Eintrag "00"
             Dim Hauptebene As String = Format(0, "00")
-            Dim Hauptebene1 As String = Pfad & Hauptebene
+            Dim Hauptebene1 As String = Kategorie & Hauptebene
             ' Only "de-DE" selects German. Every other culture edits the English name.
             If Sprache = "de-DE" Then
                 WritePrivateProfileString(Hauptebene1, "Name_GER", """" & NeuerWert & """", INF_DateiPfad)
@@ -109,14 +106,14 @@ Partial Public Class BrinoliaIniHelper
             For i As Integer = 1 To 300
                 ' From 100 on, "00" gives three digits, e.g. "Kat_100".
                 Dim Unterebene As String = Format(i, "00")
-                Dim Unterebene1 As String = Pfad & Unterebene
+                Dim Unterebene1 As String = Kategorie & Unterebene
                 Dim Ermittelter_Wert As String
                 If Sprache = "de-DE" Then
-                    Länge = GetPrivateProfileString(Unterebene1, "Name_GER", vbNullString, PfadErkennung, PfadErkennung.Length, INF_DateiPfad)
+                    Länge = GetPrivateProfileString(Unterebene1, "Name_GER", vbNullString, RetVal, RetVal.Length, INF_DateiPfad)
                 Else
-                    Länge = GetPrivateProfileString(Unterebene1, "Name_ENG", vbNullString, PfadErkennung, PfadErkennung.Length, INF_DateiPfad)
+                    Länge = GetPrivateProfileString(Unterebene1, "Name_ENG", vbNullString, RetVal, RetVal.Length, INF_DateiPfad)
                 End If
-                Ermittelter_Wert = Left(PfadErkennung, Länge)
+                Ermittelter_Wert = Left(RetVal, Länge)
 
 
                 'Abfrage bei gefundenem Wert
@@ -167,47 +164,47 @@ Partial Public Class BrinoliaIniHelper
 
     Public Sub INI_Schreiben(ByVal INI_Datei As String, ByVal INF_Datei As String, ByVal INI_DateiPfad As String)
 
-        Dim ergibt As String
+        Dim Eintrag As String
         Dim Länge As Integer
-        Dim ergibt_Zahl As Integer
-        Dim MyString As String = New String(Chr(32), 1024)
+        Dim LetzteNummer As Integer
+        Dim RetVal As String = New String(Chr(32), 1024)
         Länge = 0
 
-        ergibt_Zahl = -1
-        Dim Zähler As String
+        LetzteNummer = -1
+        Dim Nummer As String
         Dim SuchName As String
         ' Slots File00 to File300 are probed. When File300 is filled, the next entry goes to
         ' File301.
         For i As Integer = 0 To 300
-            Zähler = Format(i, "00")
-            SuchName = "File" & Zähler
-            Länge = GetPrivateProfileString("TreeOrder", SuchName, vbNullString, MyString, MyString.Length, INI_DateiPfad)
-            ergibt = Left(MyString, Länge)
+            Nummer = Format(i, "00")
+            SuchName = "File" & Nummer
+            Länge = GetPrivateProfileString("TreeOrder", SuchName, vbNullString, RetVal, RetVal.Length, INI_DateiPfad)
+            Eintrag = Left(RetVal, Länge)
 
-            If ergibt <> "" Then
+            If Eintrag <> "" Then
                 ' The number of the highest filled slot wins, so a gap such as File00 and File05
                 ' set appends after 05. When the list is empty, -1 + 1 writes File00.
-                ergibt_Zahl = Zähler
+                LetzteNummer = Nummer
             End If
 
         Next
-        WritePrivateProfileString("TreeOrder", "File" & Format(ergibt_Zahl + 1, "00"), """" & INF_Datei & """", INI_DateiPfad)
+        WritePrivateProfileString("TreeOrder", "File" & Format(LetzteNummer + 1, "00"), """" & INF_Datei & """", INI_DateiPfad)
 
     End Sub
     Public Function EintragSchreibenNeu(ByVal INF_DateiPfad As String, ByVal INF_Datei As String, ByVal UnterKategorie As String, ByVal ScanPath1 As String, ByVal ScanPath2 As String, ByVal ScanPath3 As String, ByVal ScanPath4 As String, ByVal ScanPath5 As String, ByVal ScanPath6 As String)
         Dim GefundeneUnterkategorie As String
         Dim reader As New System.IO.StreamReader(INF_DateiPfad)
-        Dim Pfad As String = reader.ReadLine
+        Dim Kategorie As String = reader.ReadLine
         Dim Länge As Integer
 
-        Pfad = Replace(Pfad, "[", "")
-        Pfad = Replace(Pfad, "]", "")
+        Kategorie = Replace(Kategorie, "[", "")
+        Kategorie = Replace(Kategorie, "]", "")
 
         reader.Close()
         reader.Dispose()
 
-        Länge = Pfad.Length
-        Pfad = Left(Pfad, Länge - 2)
+        Länge = Kategorie.Length
+        Kategorie = Left(Kategorie, Länge - 2)
 
         GefundeneUnterkategorie = ""
         Dim RetVal As String
@@ -221,7 +218,7 @@ Partial Public Class BrinoliaIniHelper
             Dim UnterEbene1 As String
 
             UnterEbene = Format(i, "00")
-            UnterEbene1 = Pfad & UnterEbene
+            UnterEbene1 = Kategorie & UnterEbene
             Länge = GetPrivateProfileString(UnterEbene1, "Name_GER", vbNullString, RetVal, RetVal.Length, INF_DateiPfad)
             GefundeneUnterkategorie = Left(RetVal, Länge)
 
@@ -271,11 +268,11 @@ Partial Public Class BrinoliaIniHelper
     End Function
 
     Public Function GetAsci(ByVal Test As String) As String
-        Dim INT2 As Integer = 0
+        Dim Summe As Integer = 0
         For i As Integer = 1 To Len(Test)
-            INT2 += Asc(Mid(Test, i, 1))
+            Summe += Asc(Mid(Test, i, 1))
         Next
-        Return INT2
+        Return Summe
     End Function
 
     Public Function INI_Neue_Modelle_Lesen(ByVal Suchpfad As String) As List(Of String)
@@ -284,8 +281,7 @@ Partial Public Class BrinoliaIniHelper
 
         ' When the file is missing, an empty list is returned.
         If IO.File.Exists(Suchpfad) Then 'Vorhandene INI vorhanden
-            Dim h(3000) As String
-            Dim Neu As String
+            Dim RetVal As String
             Dim SuchName As String = ""
             Dim Zeile As String
             Dim Categorien As List(Of String)
@@ -321,17 +317,17 @@ Partial Public Class BrinoliaIniHelper
                 ' tell numbers and file names apart.
                 Ergebnis.Add(Zahl1)
 
-                Neu = New String(Chr(32), 1024)
-                Dim ZeichenZahl As Integer = 0
-                Dim Zeichen As String = ""
+                RetVal = New String(Chr(32), 1024)
+                Dim Länge As Integer = 0
+                Dim Nummer As String = ""
                 ' Reading stops at the first missing FileNNNN. A category without File0001 adds
                 ' only its number.
                 For i As Integer = 1 To 3000
-                    Zeichen = Format(i, "0000")
-                    SuchName = "File" & Zeichen
-                    ZeichenZahl = GetPrivateProfileString(Kategorie, SuchName, vbNullString, Neu, Neu.Length, Suchpfad)
-                    If ZeichenZahl > 0 Then
-                        Ergebnis.Add(Left(Neu, ZeichenZahl))
+                    Nummer = Format(i, "0000")
+                    SuchName = "File" & Nummer
+                    Länge = GetPrivateProfileString(Kategorie, SuchName, vbNullString, RetVal, RetVal.Length, Suchpfad)
+                    If Länge > 0 Then
+                        Ergebnis.Add(Left(RetVal, Länge))
                     Else
                         Exit For
                     End If
@@ -435,26 +431,26 @@ Partial Public Class BrinoliaIniHelper
 
         Dim L_Ergebnis As New List(Of String)
         Dim reader As New System.IO.StreamReader(Suchpfad)
-        Dim MyString As String = reader.ReadLine  '***** Erste Zeile lesen
+        Dim Kategorie As String = reader.ReadLine  '***** Erste Zeile lesen
         reader.Close()
         reader.Dispose()
 
-        MyString = Replace(MyString, "[", "")
-        MyString = Replace(MyString, "]", "")
+        Kategorie = Replace(Kategorie, "[", "")
+        Kategorie = Replace(Kategorie, "]", "")
         ' This file uses three-digit suffixes: "[Kon001]" gives "Kon", and the loop probes Kon001,
         ' Kon002 and so on.
-        MyString = Left(MyString, MyString.Length - 3) 'Kürzen der Suchzahlen
+        Kategorie = Left(Kategorie, Kategorie.Length - 3) 'Kürzen der Suchzahlen
 
 
 
         ' Reading stops at the first section without a Name, so entries after a gap are not
         ' returned.
         For i As Integer = 1 To 3000
-            Dim z As String
-            Dim S As String
-            z = Format(i, "000")
-            S = MyString & z
-            Länge = GetPrivateProfileString(S, "Name", vbNullString, RetVal, RetVal.Length, Suchpfad)
+            Dim Nummer As String
+            Dim Abschnitt As String
+            Nummer = Format(i, "000")
+            Abschnitt = Kategorie & Nummer
+            Länge = GetPrivateProfileString(Abschnitt, "Name", vbNullString, RetVal, RetVal.Length, Suchpfad)
             If Länge > 0 Then
                 L_Ergebnis.Add(Left(RetVal, Länge))
             Else
@@ -477,21 +473,19 @@ Partial Public Class BrinoliaIniHelper
 
         RetVal = New String(Chr(32), 1024)
         Länge = 0
-        Dim Ueber As String = ""
-        Dim Ebene As String = ""
-        Ueber = Ueberschrift
-        Länge = GetPrivateProfileString(Ueber, "Name_GER", vbNullString, RetVal, RetVal.Length, SuchDatei)
+        Dim Schluessel As String = ""
+        Länge = GetPrivateProfileString(Ueberschrift, "Name_GER", vbNullString, RetVal, RetVal.Length, SuchDatei)
         L_Ergebnis.Add(Left(RetVal, Länge))
 
 
-        Länge = GetPrivateProfileString(Ueber, "FilterSection", vbNullString, RetVal, RetVal.Length, SuchDatei)
+        Länge = GetPrivateProfileString(Ueberschrift, "FilterSection", vbNullString, RetVal, RetVal.Length, SuchDatei)
         L_Ergebnis.Add(Left(RetVal, Länge))
 
-        Länge = GetPrivateProfileString(Ueber, "Types", vbNullString, RetVal, RetVal.Length, SuchDatei)
+        Länge = GetPrivateProfileString(Ueberschrift, "Types", vbNullString, RetVal, RetVal.Length, SuchDatei)
         L_Ergebnis.Add(Left(RetVal, Länge))
         For i As Integer = 1 To 20
-            Ebene = "ScanPath" & i
-            Länge = GetPrivateProfileString(Ueber, Ebene, vbNullString, RetVal, RetVal.Length, SuchDatei)
+            Schluessel = "ScanPath" & i
+            Länge = GetPrivateProfileString(Ueberschrift, Schluessel, vbNullString, RetVal, RetVal.Length, SuchDatei)
             L_Ergebnis.Add(Left(RetVal, Länge))
         Next
 
@@ -502,22 +496,18 @@ Partial Public Class BrinoliaIniHelper
         Suchpfad = UCase(Suchpfad)
         Suchpfad = Replace(Suchpfad, ".3DM", ".INI")
         Dim L_ergebnis As New List(Of String)
-        Dim Merkmal As String = "-#-"
-        Dim Wert As String
-        Dim Inhalt As String
+        Dim Schluessel As String
         Dim RetVal As String
         Dim Länge As Integer
-        Wert = ""
-        Inhalt = "MovAxis"
-        Merkmal = "_GER"
+        Schluessel = ""
         RetVal = New String(Chr(32), 1024)
         Länge = 0
         Dim rest As String
         ' Axes 1 to 100 are probed, and gaps are skipped rather than ending the loop. Each entry
         ' reads "number-#-name", e.g. "3-#-Tür".
         For i As Integer = 1 To 100
-            Wert = Inhalt & i & Merkmal
-            Länge = GetPrivateProfileString("FileInfo", Wert, vbNullString, RetVal, RetVal.Length, Suchpfad)
+            Schluessel = "MovAxis" & i & "_GER"
+            Länge = GetPrivateProfileString("FileInfo", Schluessel, vbNullString, RetVal, RetVal.Length, Suchpfad)
             If Länge > 0 Then
                 rest = Left(RetVal, Länge)
                 L_ergebnis.Add(i & "-#-" & rest)

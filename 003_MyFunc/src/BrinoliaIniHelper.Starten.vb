@@ -365,13 +365,13 @@ Partial Public Class BrinoliaIniHelper
 
                 Dim Username1 As String = ""
                 'Many user
-                Dim SerachName As String
+                Dim SearchName As String
                 ' Walks every profile under HKEY_USERS and keeps the first one that has the EEXP
                 ' key. When several users have it, the enumeration order of GetSubKeyNames decides
                 ' which user's settings are returned.
-                For Each SerachName In UserKey.GetSubKeyNames()
+                For Each SearchName In UserKey.GetSubKeyNames()
                     Try
-                        k1 = UserKey.OpenSubKey(SerachName & "\Software\Trend\BRINOLIA 11.00\EEXP", False)
+                        k1 = UserKey.OpenSubKey(SearchName & "\Software\Trend\BRINOLIA 11.00\EEXP", False)
                         ' OpenSubKey returns Nothing for a profile without the key, so reading
                         ' Name throws and the catch moves on to the next profile.
                         Username1 = k1.Name
@@ -460,10 +460,10 @@ Partial Public Class BrinoliaIniHelper
 
                 Dim Username1 As String = ""
                 'Many user
-                Dim SerachName As String
-                For Each SerachName In UserKey.GetSubKeyNames()
+                Dim SearchName As String
+                For Each SearchName In UserKey.GetSubKeyNames()
                     Try
-                        k1 = UserKey.OpenSubKey(SerachName & "\Software\Trend\BRINOLIA 12.00\EEXP", False)
+                        k1 = UserKey.OpenSubKey(SearchName & "\Software\Trend\BRINOLIA 12.00\EEXP", False)
                         Username1 = k1.Name
                     Catch ex As Exception
                         Continue For
@@ -539,10 +539,10 @@ Partial Public Class BrinoliaIniHelper
 
                 Dim Username1 As String = ""
                 'Many user
-                Dim SerachName As String
-                For Each SerachName In UserKey.GetSubKeyNames()
+                Dim SearchName As String
+                For Each SearchName In UserKey.GetSubKeyNames()
                     Try
-                        k1 = UserKey.OpenSubKey(SerachName & "\Software\Trend\BRINOLIA 13.00\EEXP", False)
+                        k1 = UserKey.OpenSubKey(SearchName & "\Software\Trend\BRINOLIA 13.00\EEXP", False)
                         Username1 = k1.Name
                     Catch ex As Exception
                         Continue For
@@ -618,10 +618,10 @@ Partial Public Class BrinoliaIniHelper
 
                 Dim Username1 As String = ""
                 'Many user
-                Dim SerachName As String
-                For Each SerachName In UserKey.GetSubKeyNames()
+                Dim SearchName As String
+                For Each SearchName In UserKey.GetSubKeyNames()
                     Try
-                        k1 = UserKey.OpenSubKey(SerachName & "\Software\Trend\BRINOLIA 14.00\EEXP", False)
+                        k1 = UserKey.OpenSubKey(SearchName & "\Software\Trend\BRINOLIA 14.00\EEXP", False)
                         Username1 = k1.Name
                     Catch ex As Exception
                         Continue For
@@ -696,10 +696,10 @@ Partial Public Class BrinoliaIniHelper
 
                 Dim Username1 As String = ""
                 'Many user
-                Dim SerachName As String
-                For Each SerachName In UserKey.GetSubKeyNames()
+                Dim SearchName As String
+                For Each SearchName In UserKey.GetSubKeyNames()
                     Try
-                        k1 = UserKey.OpenSubKey(SerachName & "\Software\Trend\BRINOLIA 15.00\EEXP", False)
+                        k1 = UserKey.OpenSubKey(SearchName & "\Software\Trend\BRINOLIA 15.00\EEXP", False)
                         Username1 = k1.Name
                     Catch ex As Exception
                         Continue For

@@ -19,8 +19,6 @@ Partial Public Class BrinoliaIniHelper
 			'experts
 			daten.BRINOLIAVersion = 10000
 			Try
-				Dim Rueckgabewert As UInt32 = 0
-
 				Dim KeyComputer As Microsoft.Win32.RegistryKey = Nothing
 
 				Dim regkey2 As Microsoft.Win32.RegistryKey = Nothing
@@ -67,12 +65,9 @@ Partial Public Class BrinoliaIniHelper
 			'experts
 			daten.BRINOLIAVersion = 7
 			Try
-				Dim Rueckgabewert As UInt32 = 0
-
 				Dim KeyComputer As Microsoft.Win32.RegistryKey = Nothing
 				Dim KeyUser As Microsoft.Win32.RegistryKey = Nothing
 				Dim regkey As Microsoft.Win32.RegistryKey = Nothing
-				Dim regkey2 As Microsoft.Win32.RegistryKey = Nothing
 
 				If System.Environment.Is64BitOperatingSystem Then
 					KeyComputer = Microsoft.Win32.RegistryKey.OpenBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, Microsoft.Win32.RegistryView.Registry64)
@@ -129,12 +124,9 @@ Partial Public Class BrinoliaIniHelper
 			'experts
 			daten.BRINOLIAVersion = 8
 			Try
-				Dim Rueckgabewert As UInt32 = 0
-
 				Dim KeyComputer As Microsoft.Win32.RegistryKey = Nothing
 				Dim KeyUser As Microsoft.Win32.RegistryKey = Nothing
 				Dim regkey As Microsoft.Win32.RegistryKey = Nothing
-				Dim regkey2 As Microsoft.Win32.RegistryKey = Nothing
 
 				If System.Environment.Is64BitOperatingSystem Then
 					KeyComputer = Microsoft.Win32.RegistryKey.OpenBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, Microsoft.Win32.RegistryView.Registry64)
@@ -181,12 +173,9 @@ Partial Public Class BrinoliaIniHelper
 			'experts
 			daten.BRINOLIAVersion = 9
 			Try
-				Dim Rueckgabewert As UInt32 = 0
-
 				Dim KeyComputer As Microsoft.Win32.RegistryKey = Nothing
 				Dim KeyUser As Microsoft.Win32.RegistryKey = Nothing
 				Dim regkey As Microsoft.Win32.RegistryKey = Nothing
-				Dim regkey2 As Microsoft.Win32.RegistryKey = Nothing
 
 				If System.Environment.Is64BitOperatingSystem Then
 					KeyComputer = Microsoft.Win32.RegistryKey.OpenBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, Microsoft.Win32.RegistryView.Registry64)
@@ -233,12 +222,9 @@ Partial Public Class BrinoliaIniHelper
 			'experts
 			daten.BRINOLIAVersion = 10
 			Try
-				Dim Rueckgabewert As UInt32 = 0
-
 				Dim KeyComputer As Microsoft.Win32.RegistryKey = Nothing
 				Dim KeyUser As Microsoft.Win32.RegistryKey = Nothing
 				Dim regkey As Microsoft.Win32.RegistryKey = Nothing
-				Dim regkey2 As Microsoft.Win32.RegistryKey = Nothing
 
 				If System.Environment.Is64BitOperatingSystem Then
 					KeyComputer = Microsoft.Win32.RegistryKey.OpenBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, Microsoft.Win32.RegistryView.Registry64)
@@ -312,8 +298,6 @@ Partial Public Class BrinoliaIniHelper
 			' experts
 			daten.BRINOLIAVersion = 11
 			Try
-				Dim Rueckgabewert As UInt32 = 0
-
 				Dim KeyComputer As Microsoft.Win32.RegistryKey = Nothing
 				Dim KeyUser As Microsoft.Win32.RegistryKey = Nothing
 				Dim regkey As Microsoft.Win32.RegistryKey = Nothing
@@ -392,8 +376,6 @@ Partial Public Class BrinoliaIniHelper
 			' experts
 			daten.BRINOLIAVersion = 12
 			Try
-				Dim Rueckgabewert As UInt32 = 0
-
 				Dim KeyComputer As Microsoft.Win32.RegistryKey = Nothing
 				Dim KeyUser As Microsoft.Win32.RegistryKey = Nothing
 				Dim regkey As Microsoft.Win32.RegistryKey = Nothing
@@ -471,15 +453,12 @@ Partial Public Class BrinoliaIniHelper
 			' experts
 			daten.BRINOLIAVersion = 13
 			Try
-				Dim Rueckgabewert As UInt32 = 0
-
 				Dim KeyComputer As Microsoft.Win32.RegistryKey = Nothing
 				Dim KeyUser As Microsoft.Win32.RegistryKey = Nothing
 				Dim Regkey As Microsoft.Win32.RegistryKey = Nothing
 				Dim regkey2 As Microsoft.Win32.RegistryKey = Nothing
 
 				If System.Environment.Is64BitOperatingSystem Then
-					Dim Namea As String = ""
 					KeyComputer = Microsoft.Win32.RegistryKey.OpenBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, Microsoft.Win32.RegistryView.Registry64)
 					KeyUser = Microsoft.Win32.RegistryKey.OpenBaseKey(Microsoft.Win32.RegistryHive.Users, Microsoft.Win32.RegistryView.Registry64)
 				Else
@@ -555,8 +534,6 @@ Partial Public Class BrinoliaIniHelper
 			' experts
 			daten.BRINOLIAVersion = 14
 			Try
-				Dim Rueckgabewert As UInt32 = 0
-
 				Dim KeyComputer As Microsoft.Win32.RegistryKey = Nothing
 				Dim KeyUser As Microsoft.Win32.RegistryKey = Nothing
 				Dim Regkey As Microsoft.Win32.RegistryKey = Nothing
@@ -631,8 +608,6 @@ Partial Public Class BrinoliaIniHelper
 			' experts
 			daten.BRINOLIAVersion = 15
 			Try
-				Dim Rueckgabewert As UInt32 = 0
-
 				Dim KeyComputer As Microsoft.Win32.RegistryKey = Nothing
 				Dim KeyUser As Microsoft.Win32.RegistryKey = Nothing
 				Dim Regkey As Microsoft.Win32.RegistryKey = Nothing
@@ -707,8 +682,6 @@ Partial Public Class BrinoliaIniHelper
 			' experts
 			daten.BRINOLIAVersion = 16
 			Try
-				Dim Rueckgabewert As UInt32 = 0
-
 				Dim KeyComputer As Microsoft.Win32.RegistryKey = Nothing
 				Dim KeyUser As Microsoft.Win32.RegistryKey = Nothing
 				Dim Regkey As Microsoft.Win32.RegistryKey = Nothing
@@ -782,8 +755,6 @@ Partial Public Class BrinoliaIniHelper
 			' experts
 			daten.BRINOLIAVersion = 17
 			Try
-				Dim Rueckgabewert As UInt32 = 0
-
 				Dim KeyComputer As Microsoft.Win32.RegistryKey = Nothing
 				Dim KeyUser As Microsoft.Win32.RegistryKey = Nothing
 				Dim Regkey As Microsoft.Win32.RegistryKey = Nothing
@@ -858,8 +829,6 @@ Partial Public Class BrinoliaIniHelper
 			' experts
 			daten.BRINOLIAVersion = 18
 			Try
-				Dim Rueckgabewert As UInt32 = 0
-
 				Dim KeyComputer As Microsoft.Win32.RegistryKey = Nothing
 				Dim KeyUser As Microsoft.Win32.RegistryKey = Nothing
 				Dim Regkey As Microsoft.Win32.RegistryKey = Nothing
@@ -933,8 +902,6 @@ Partial Public Class BrinoliaIniHelper
 			' experts
 			daten.BRINOLIAVersion = 19
 			Try
-				Dim Rueckgabewert As UInt32 = 0
-
 				Dim KeyComputer As Microsoft.Win32.RegistryKey = Nothing
 				Dim KeyUser As Microsoft.Win32.RegistryKey = Nothing
 				Dim Regkey As Microsoft.Win32.RegistryKey = Nothing
@@ -1008,8 +975,6 @@ Partial Public Class BrinoliaIniHelper
 			' experts
 			daten.BRINOLIAVersion = 20
 			Try
-				Dim Rueckgabewert As UInt32 = 0
-
 				Dim KeyComputer As Microsoft.Win32.RegistryKey = Nothing
 				Dim KeyUser As Microsoft.Win32.RegistryKey = Nothing
 				Dim Regkey As Microsoft.Win32.RegistryKey = Nothing
@@ -1083,8 +1048,6 @@ Partial Public Class BrinoliaIniHelper
 			' experts
 			daten.BRINOLIAVersion = 21
 			Try
-				Dim Rueckgabewert As UInt32 = 0
-
 				Dim KeyComputer As Microsoft.Win32.RegistryKey = Nothing
 				Dim KeyUser As Microsoft.Win32.RegistryKey = Nothing
 				Dim Regkey As Microsoft.Win32.RegistryKey = Nothing
@@ -1158,8 +1121,6 @@ Partial Public Class BrinoliaIniHelper
 			' experts
 			daten.BRINOLIAVersion = 22
 			Try
-				Dim Rueckgabewert As UInt32 = 0
-
 				Dim KeyComputer As Microsoft.Win32.RegistryKey = Nothing
 				Dim KeyUser As Microsoft.Win32.RegistryKey = Nothing
 				Dim Regkey As Microsoft.Win32.RegistryKey = Nothing

@@ -14,12 +14,12 @@ Partial Public Class BrinoliaIniHelper
             ' name was set.
             Threading.Thread.Sleep(WarteZeit)
             Dim TrackID As Integer
-            Dim PreSignDaten As Boolean
+            Dim Gelesen As Boolean
             ' The -1 start value keeps the loop running until GetTrackId writes 0 or more. There
             ' is no other exit.
             TrackID = -1
             Do
-                PreSignDaten = .GetTrackId(TrackID)
+                Gelesen = .GetTrackId(TrackID)
                 If TrackID = 0 Then
                     ' A 0 is replaced by GetModelInfo / 2. This is floating division rounded to
                     ' Integer, so 7 gives 3.5, which rounds to 4. A negative result keeps the loop
@@ -32,84 +32,78 @@ Partial Public Class BrinoliaIniHelper
             Loop Until TrackID > -1
 
             Threading.Thread.Sleep(100)
-            Dim IstKabine, IstSmoke, IstDust, IstFire, IstLight As Boolean
-            Dim A, S As Boolean
-            IstKabine = .IsCabin
-            M.isCabin = IstKabine
+            Dim Beladbar, Befahrbar As Boolean
+            M.isCabin = .IsCabin
 
-            IstSmoke = .IsSmoke
-            M.isSmoke = IstSmoke
+            M.isSmoke = .IsSmoke
 
-            IstDust = .IsDust
-            M.isDust = IstDust
+            M.isDust = .IsDust
 
-            IstFire = .IsFire
-            M.isFire = IstFire
+            M.isFire = .IsFire
 
-            IstLight = .IsImmoLight
-            M.isLight = IstLight
-            PreSignDaten = .IsVehicleLoad(A, S)
-            M.isBeladbar = A
-            M.isBefahrbar = S
+            M.isLight = .IsImmoLight
+            Gelesen = .IsVehicleLoad(Beladbar, Befahrbar)
+            M.isBeladbar = Beladbar
+            M.isBefahrbar = Befahrbar
 
             Dim Wind, Zug As Boolean
-            PreSignDaten = .IsWind(Wind, Zug)
+            Gelesen = .IsWind(Wind, Zug)
             M.isWindeinfluss = Wind
             M.isZugeinfluss = Zug
 
             Dim LODA, Lod0, Lod1, Lod2, Lod3, Lod4 As Integer
             Dim L As Daten_LOD
 
-            PreSignDaten = .GetLODInfo(LODA, Lod0, Lod1, Lod2, Lod3, Lod4)
+            Gelesen = .GetLODInfo(LODA, Lod0, Lod1, Lod2, Lod3, Lod4)
 
-            Dim ARV As Integer
-            Dim FlagLod As Integer
-            Dim Null2, Null3, Rest As Integer
+            Dim Stufe0 As Integer
+            Dim Stufe1 As Integer
+            Dim Stufe2, Stufe3, Rest As Integer
             ' The stored levels are shifted: Lod1 becomes level 0, and Lod0 is used only as the
             ' fallback and the total.
-            ARV = Lod1
-            FlagLod = Lod2
-            Null2 = Lod3
-            Null3 = Lod4
+            Stufe0 = Lod1
+            Stufe1 = Lod2
+            Stufe2 = Lod3
+            Stufe3 = Lod4
             Rest = 0
 
-            Dim sum As Integer
-            sum = 0
-            If ARV = 0 Then
-                ARV = Lod0
+            Dim Anzahl As Integer
+            Anzahl = 0
+            If Stufe0 = 0 Then
+                Stufe0 = Lod0
             End If
             ' In a single-line If, all three colon-separated assignments belong to Else. Once a
             ' level is 0 or equals the one before it, that level and all later ones are zeroed,
-            ' and sum stops growing.
-            If Not (ARV = FlagLod) And Not (FlagLod = 0) Then sum += 1 Else FlagLod = 0 : Null2 = 0 : Null3 = 0
+            ' and Anzahl stops growing.
+            If Not (Stufe0 = Stufe1) And Not (Stufe1 = 0) Then Anzahl += 1 Else Stufe1 = 0 : Stufe2 = 0 : Stufe3 = 0
 
-            If Not (FlagLod = Null2) And Not (Null2 = 0) Then
-                sum += 1
+            If Not (Stufe1 = Stufe2) And Not (Stufe2 = 0) Then
+                Anzahl += 1
             Else
-                Null2 = 0 : Null3 = 0
+                Stufe2 = 0 : Stufe3 = 0
             End If
 
-            If Not (Null2 = Null3) And Not (Null3 = 0) Then
-                sum += 1
+            If Not (Stufe2 = Stufe3) And Not (Stufe3 = 0) Then
+                Anzahl += 1
                 ' Rest is computed only when every level differs from the one before it. Example:
-                ' Lod0=1000, Lod1=600, Lod2=300, Lod3=80, Lod4=20 gives sum=3 and Rest=0.
-                Rest = Lod0 - ARV - FlagLod - Null2 - Null3
+                ' Lod0=1000, Lod1=600, Lod2=300, Lod3=80, Lod4=20 gives Anzahl=3 and Rest=0.
+                Rest = Lod0 - Stufe0 - Stufe1 - Stufe2 - Stufe3
             Else
-                Null3 = 0
+                Stufe3 = 0
             End If
 
             L = New Daten_LOD
-            L.AnzahlLod = sum
-            L.Lod0 = ARV
-            L.Lod1 = FlagLod
-            L.Lod2 = Null2
-            L.Lod3 = Null3
+            L.AnzahlLod = Anzahl
+            L.Lod0 = Stufe0
+            L.Lod1 = Stufe1
+            L.Lod2 = Stufe2
+            L.Lod3 = Stufe3
             L.Lod4 = Rest
 
             M.Lod.Add(L)
 
             Dim Diff1, Diff2, Diff3 As Boolean
-            PreSignDaten = .GetUserTextureInfo(Diff1, Diff2, Diff3)
+            Gelesen = .GetUserTextureInfo(Diff1, Diff2, Diff3)
 
             ' Always adds exactly three entries, in this order.
             M.UserTexture.Add(Diff1)
@@ -118,22 +112,22 @@ Partial Public Class BrinoliaIniHelper
 
 
             Dim Achsen, Fahrzeug, Schutt, Water As Boolean
-            Dim TEM_Soundset As Daten_Sound
-            PreSignDaten = .IsSound(Achsen, Fahrzeug, Schutt, Water)
+            Dim Soundset As Daten_Sound
+            Gelesen = .IsSound(Achsen, Fahrzeug, Schutt, Water)
 
-            TEM_Soundset = New Daten_Sound
-            TEM_Soundset.AxisSnd = Achsen
-            TEM_Soundset.VehicleSnd = Fahrzeug
-            TEM_Soundset.DebrisSnd = Schutt
-            TEM_Soundset.WaterSnd = Water
-            M.Sound.Add(TEM_Soundset)
+            Soundset = New Daten_Sound
+            Soundset.AxisSnd = Achsen
+            Soundset.VehicleSnd = Fahrzeug
+            Soundset.DebrisSnd = Schutt
+            Soundset.WaterSnd = Water
+            M.Sound.Add(Soundset)
 
 
             Dim MaxGewicht, MaxBremse, Bremse, Bumper, BumperR, Zugkraft1, Reduct1, Reduct2, Reduct3 As Single
             Dim Skid As Integer
-            PreSignDaten = .GetVehicleInfo(MaxGewicht, MaxBremse, Bremse, Bumper, BumperR)
+            Gelesen = .GetVehicleInfo(MaxGewicht, MaxBremse, Bremse, Bumper, BumperR)
 
-            PreSignDaten = .GetVehicleEngineInfo(Zugkraft1, Reduct1, Reduct2, Reduct3, Skid)
+            Gelesen = .GetVehicleEngineInfo(Zugkraft1, Reduct1, Reduct2, Reduct3, Skid)
 
             Dim MaxSpeed As Single
             MaxSpeed = .GetMaxSpeed
@@ -141,38 +135,38 @@ Partial Public Class BrinoliaIniHelper
 
             Dim Gear As Integer
             Dim WheelRad, GR1, GR2, GR3, GR4, GR5, GR6, GR7, GR8, GR9, GR10 As Single
-            PreSignDaten = .GetVehicleTransmissionInfo(Gear, WheelRad, GR1, GR2, GR3, GR4, GR5, GR6, GR7, GR8, GR9, GR10)
+            Gelesen = .GetVehicleTransmissionInfo(Gear, WheelRad, GR1, GR2, GR3, GR4, GR5, GR6, GR7, GR8, GR9, GR10)
 
-            Dim TEM_Leist As New Daten_Leistung
+            Dim Leistung As New Daten_Leistung
 
-            TEM_Leist.fWeight = MaxGewicht
-            TEM_Leist.fMaxBreaks = MaxBremse
-            TEM_Leist.fMaxSpeed = MaxSpeed
-            TEM_Leist.fBreaks = Bremse
-            TEM_Leist.fFrontBumper = Bumper
-            TEM_Leist.fBackBumper = BumperR
+            Leistung.fWeight = MaxGewicht
+            Leistung.fMaxBreaks = MaxBremse
+            Leistung.fMaxSpeed = MaxSpeed
+            Leistung.fBreaks = Bremse
+            Leistung.fFrontBumper = Bumper
+            Leistung.fBackBumper = BumperR
 
-            TEM_Leist.fPower = Zugkraft1
-            TEM_Leist.fRatioU1 = Reduct1
-            TEM_Leist.fRatioU2 = Reduct2
-            TEM_Leist.fRatioU3 = Reduct3
+            Leistung.fPower = Zugkraft1
+            Leistung.fRatioU1 = Reduct1
+            Leistung.fRatioU2 = Reduct2
+            Leistung.fRatioU3 = Reduct3
 
-            TEM_Leist.iSkid = Skid
+            Leistung.iSkid = Skid
 
-            TEM_Leist.iGearCnt = Gear
-            TEM_Leist.fWheelRadius = WheelRad
-            TEM_Leist.fGear1 = GR1
-            TEM_Leist.fGear2 = GR2
-            TEM_Leist.fGear3 = GR3
-            TEM_Leist.fGear4 = GR4
-            TEM_Leist.fGear5 = GR5
-            TEM_Leist.fGear6 = GR6
-            TEM_Leist.fGear7 = GR7
-            TEM_Leist.fGear8 = GR8
-            TEM_Leist.fGear9 = GR9
-            TEM_Leist.fGear10 = GR10
+            Leistung.iGearCnt = Gear
+            Leistung.fWheelRadius = WheelRad
+            Leistung.fGear1 = GR1
+            Leistung.fGear2 = GR2
+            Leistung.fGear3 = GR3
+            Leistung.fGear4 = GR4
+            Leistung.fGear5 = GR5
+            Leistung.fGear6 = GR6
+            Leistung.fGear7 = GR7
+            Leistung.fGear8 = GR8
+            Leistung.fGear9 = GR9
+            Leistung.fGear10 = GR10
 
-            M.Leistung.Add(TEM_Leist)
+            M.Leistung.Add(Leistung)
 
 
             ' Reads at most 51 axes (indices 0 to 50). It stops at the first index whose name
@@ -188,8 +182,8 @@ Partial Public Class BrinoliaIniHelper
                 ' Min and Max have no initializer, so they keep the previous iteration's values if
                 ' GetAxisInfo leaves them unset.
                 Dim Min, Max As Single
-                PreSignDaten = .GetBRINOLIAAxisInfo(T, AX_Name, A_NR)
-                PreSignDaten = .GetAxisInfo(A_NR, AX_Name_B, Min, Max)
+                Gelesen = .GetBRINOLIAAxisInfo(T, AX_Name, A_NR)
+                Gelesen = .GetAxisInfo(A_NR, AX_Name_B, Min, Max)
 
                 If Not AX_Name.StartsWith(Chr(0), StringComparison.Ordinal) Then
                     AX_Name = AX_Name.Replace(Chr(0) & "#", "")
