@@ -17,34 +17,26 @@ Public Class XmlTreeView
 
     'fill the treeview
     Private Shared Sub FillTreeView(ByVal CurrentNodes As TreeNodeCollection, ByVal xNode As XmlNode)
-        Dim i As Integer = 0
-        Dim S As String = ""
-        Try
-            S = xNode.Attributes("ICN").InnerText
-        Catch ex As Exception
-        End Try
-        Try
-            S = xNode.Attributes("Name").InnerText
-        Catch ex As Exception
-        End Try
+        Dim NodeImageIndex As Integer = 0
+        Dim NodeText As String = ""
         'create treeNode from current xmlnode
         For Each xN As XmlNode In xNode.ChildNodes
             ' A missing attribute makes the indexer return Nothing, so InnerText throws. The empty
             ' Catch lets the node still be added, with an empty text and image index 0.
-            S = ""
-            i = 0
+            NodeText = ""
+            NodeImageIndex = 0
             Try
-                S = xN.Attributes("Name").InnerText
+                NodeText = xN.Attributes("Name").InnerText
             Catch
             End Try
             Try
                 ' ICN becomes the node's image index. Non-numeric text makes CInt throw, and that
                 ' is ignored.
-                i = CInt(xN.Attributes("ICN").InnerText)
+                NodeImageIndex = CInt(xN.Attributes("ICN").InnerText)
             Catch
             End Try
             'now add the node
-            FillTreeView(CurrentNodes.Add(xN.Name, S, i).Nodes, xN)
+            FillTreeView(CurrentNodes.Add(xN.Name, NodeText, NodeImageIndex).Nodes, xN)
         Next
 
     End Sub

@@ -14,33 +14,33 @@ Public Class frm_Auswahl
 
         ' Node texts must not contain a backslash, because FullPath joins the levels with it and
         ' each part is matched against the Name attribute of Ebene1, Ebene2 and so on.
-        Dim durchlauf() As String = Split(TreeView1.SelectedNode.FullPath, "\")
+        Dim Pfadteile() As String = Split(TreeView1.SelectedNode.FullPath, "\")
         Dim Datei As String = ""
 
-        For Each pe1 In From PS In xE.Elements("Ebene1") Where PS.@Name = durchlauf(0) Select PS
+        For Each pe1 In From PS In xE.Elements("Ebene1") Where PS.@Name = Pfadteile(0) Select PS
 
             lbl_Thema.Text = pe1.@Name1
 
-            If durchlauf.Count > 1 Then
-                For Each pe2 In From PS In pe1.Elements("Ebene2") Where PS.@Name = durchlauf(1)
+            If Pfadteile.Count > 1 Then
+                For Each pe2 In From PS In pe1.Elements("Ebene2") Where PS.@Name = Pfadteile(1)
                     lbl_Thema.Text = pe2.@Name1
 
-                    If durchlauf.Count > 2 Then
+                    If Pfadteile.Count > 2 Then
 
-                        For Each pe3 In From PS In pe2.Elements("Ebene3") Where PS.@Name = durchlauf(2)
+                        For Each pe3 In From PS In pe2.Elements("Ebene3") Where PS.@Name = Pfadteile(2)
                             lbl_Thema.Text = pe3.@Name1
                             ' Only an Ebene3 entry sets the file; Ebene4 and Ebene5 change just
                             ' the title.
                             Datei = UCase(pe3.@Datei)
 
-                            If durchlauf.Count > 3 Then
+                            If Pfadteile.Count > 3 Then
 
-                                For Each pe4 In From PS In pe3.Elements("Ebene4") Where PS.@Name = durchlauf(3)
+                                For Each pe4 In From PS In pe3.Elements("Ebene4") Where PS.@Name = Pfadteile(3)
                                     lbl_Thema.Text = pe4.@Name1
 
-                                    If durchlauf.Count > 4 Then
+                                    If Pfadteile.Count > 4 Then
 
-                                        For Each pe5 In From PS In pe4.Elements("Ebene5") Where PS.@Name = durchlauf(4)
+                                        For Each pe5 In From PS In pe4.Elements("Ebene5") Where PS.@Name = Pfadteile(4)
                                             lbl_Thema.Text = pe5.@Name1
 
 
@@ -144,7 +144,7 @@ Public Class frm_Auswahl
 
     End Sub
     Private Sub player_stopped(sender As Object, e As EventArgs) Handles player.Stopped
-        BeginInvoke(New Voids(AddressOf playerstoped))
+        BeginInvoke(New Voids(AddressOf PlayerStopped))
     End Sub
     Private Sub TrackBar1_Scroll(sender As Object, e As EventArgs) Handles TrackBar1.Scroll
         player.Position = New TimeSpan(0, 0, 0, 0, TrackBar1.Value)
@@ -172,7 +172,7 @@ Public Class frm_Auswahl
     Private Sub PositionChanged()
 
         ' Once playback has stopped, a position update is skipped so it cannot overwrite the reset
-        ' done in playerstoped.
+        ' done in PlayerStopped.
         If player.State = MediaPlayerState.Stopped Then Exit Sub
         ' The value must stay between 0 and TrackBar1.Maximum, or the track bar throws.
         Me.TrackBar1.Value = CInt(player.Position.TotalMilliseconds)
@@ -181,7 +181,7 @@ Public Class frm_Auswahl
 
     End Sub
 
-    Private Sub playerstoped()
+    Private Sub PlayerStopped()
         Me.TrackBar1.Value = 0
         Me.Label1.Text = "00:00:00 / 00:00:00"
         Me.Text = "Media Player"
