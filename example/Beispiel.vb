@@ -1,6 +1,6 @@
 ''' <summary>
 ''' A caller of both libraries: reads the entries and the icon of a catalogue INF file with
-''' 003_MyFunc, and gives the icon's attributes, labelled from a language file, with 001_Builder.
+''' MyFunc, and gives the icon's attributes, labelled from a language file, with Builder.
 ''' </summary>
 Module Beispiel
     Sub Main()

@@ -1,5 +1,5 @@
 ' Stand-in for DirectShowLib and DirectShow, the Windows COM media framework, which are not to be
-' had here. It holds only the types and members that 002_DirectShow's MediaPlayer uses. The filter
+' had here. It holds only the types and members that DirectShow's MediaPlayer uses. The filter
 ' graph reads the length and picture size from an AVI file's main header and runs a clock for the
 ' position; it decodes and renders nothing: the current image is a blank frame of the file's size.
 

@@ -1,5 +1,5 @@
-/* Stand-in for the two profile (INI file) calls of Windows' kernel32 that 001_Builder and
-   003_MyFunc declare: GetPrivateProfileStringA and WritePrivateProfileStringA. Built as
+/* Stand-in for the two profile (INI file) calls of Windows' kernel32 that Builder and
+   MyFunc declare: GetPrivateProfileStringA and WritePrivateProfileStringA. Built as
    libkernel32.so, the name under which Mono looks for Lib "kernel32". */
 #include <stdio.h>
 #include <stdlib.h>

@@ -1,4 +1,4 @@
-/* Stand-in for FindWindowEx of Windows' user32.dll, as 001_Builder's Funktionen.HWND calls it:
+/* Stand-in for FindWindowEx of Windows' user32.dll, as Builder's Funktionen.HWND calls it:
    the windows are X11 windows (Mono's Windows Forms windows under Xvfb or a display). Class and
    title are not compared: HWND always passes Nothing for both. Built as libuser32.dll.so, the
    name under which Mono looks for Lib "user32.dll".
