@@ -4,7 +4,7 @@
 ''' </summary>
 Module Programm
     ''' <summary>The topic tree: Ebene1 to Ebene5 elements with Name, Name1 and, on Ebene3, Datei.</summary>
-    Public xE As XElement
+    Public ThemenBaum As XElement
     Public TextMeldung As String
     Public WarteZeit As Integer
     Public WithEvents EigenerTimer As New Timer
@@ -32,7 +32,7 @@ Module Programm
     ''' <summary>The selection screen with the topic tree from the Video folder that it plays from.</summary>
     Public Function AuswahlLaden() As frm_Auswahl
         Dim Themen As String = IO.Path.Combine(UCase(Application.StartupPath), "VIDEO", "THEMEN.XML")
-        xE = XElement.Load(Themen)
+        ThemenBaum = XElement.Load(Themen)
         Dim Auswahl As New frm_Auswahl
         XmlTreeView.LoadFromXml(Themen, Auswahl.TreeView1)
         Return Auswahl

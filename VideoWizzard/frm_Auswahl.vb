@@ -17,7 +17,7 @@ Public Class frm_Auswahl
         Dim Pfadteile() As String = Split(TreeView1.SelectedNode.FullPath, "\")
         Dim Datei As String = ""
 
-        For Each pe1 In From PS In xE.Elements("Ebene1") Where PS.@Name = Pfadteile(0) Select PS
+        For Each pe1 In From PS In ThemenBaum.Elements("Ebene1") Where PS.@Name = Pfadteile(0) Select PS
 
             lbl_Thema.Text = pe1.@Name1
 
