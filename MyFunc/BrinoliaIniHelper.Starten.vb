@@ -38,8 +38,8 @@ Partial Public Class BrinoliaIniHelper
 
         Dim Vers As Integer
         Dim Dir As String = ""
-        Dim Ver As String = ""
-        Dim Rec As String = ""
+        Dim Verzeichnis As String = ""
+        Dim Ressourcen As String = ""
         ' Stays Nothing unless some branch completes, so callers get Nothing rather than an empty
         ' string when no installation is found.
         Dim Ret As String = Nothing
@@ -59,10 +59,10 @@ Partial Public Class BrinoliaIniHelper
 
                 Dir = k.GetValue("Directory").ToString
                 LastAnl = k.GetValue("LastAnl").ToString
-                Ver = k.GetValue("Directory").ToString
+                Verzeichnis = k.GetValue("Directory").ToString
                 ' This branch does not read ResBase, CtrlWindow or Scan. A result from here
                 ' carries the "\Resourcen" folder, False and an empty scan option.
-                Rec = Ver & "\Resourcen"
+                Ressourcen = Verzeichnis & "\Resourcen"
                 Dim Version1 As UInt32 = 0
                 Version1 = CUInt(k.GetValue("Version", 0))
                 If Version1 > 0 Then
@@ -73,7 +73,7 @@ Partial Public Class BrinoliaIniHelper
                     Vers = 0
                 End If
 
-                Ret = Ver & "--##--" & Rec & "--##--" & Vers & "--##--" & CW & "--##--" & ScanF & "--##--" & LastAnl
+                Ret = Verzeichnis & "--##--" & Ressourcen & "--##--" & Vers & "--##--" & CW & "--##--" & ScanF & "--##--" & LastAnl
             Catch m As Exception
 
             End Try
@@ -85,8 +85,8 @@ Partial Public Class BrinoliaIniHelper
 
                 Dir = k.GetValue("Directory").ToString
                 LastAnl = k.GetValue("LastAnl").ToString
-                Rec = k.GetValue("ResBase").ToString
-                Ver = k.GetValue("Directory").ToString
+                Ressourcen = k.GetValue("ResBase").ToString
+                Verzeichnis = k.GetValue("Directory").ToString
                 Dim CtrlWindow1 As UInt32 = 0
                 ' The value is converted from its text form, so a non-numeric entry throws and
                 ' discards this branch.
@@ -100,7 +100,7 @@ Partial Public Class BrinoliaIniHelper
                 Else
                     Vers = 0
                 End If
-                Ret = Ver & "--##--" & Rec & "--##--" & Vers & "--##--" & CW & "--##--" & ScanF & "--##--" & LastAnl
+                Ret = Verzeichnis & "--##--" & Ressourcen & "--##--" & Vers & "--##--" & CW & "--##--" & ScanF & "--##--" & LastAnl
             Catch m As Exception
             End Try
         End If
@@ -115,8 +115,8 @@ Partial Public Class BrinoliaIniHelper
                 k = ThisKey.OpenSubKey("SOFTWARE\Trend\BRINOLIA 7.00\EEXP", False)
 
                 Dir = k.GetValue("Directory").ToString
-                Rec = k.GetValue("ResBase").ToString
-                Ver = k.GetValue("Directory").ToString
+                Ressourcen = k.GetValue("ResBase").ToString
+                Verzeichnis = k.GetValue("Directory").ToString
                 Dim Version1 As UInt32 = 0
                 Version1 = CUInt(k.GetValue("Version", 0))
                 If Version1 > 0 Then
@@ -130,7 +130,7 @@ Partial Public Class BrinoliaIniHelper
                 CW = CtrlWindow1 <> 0
                 ScanF = k.GetValue("Scan").ToString
                 ' Five fields only, because versions 7 to 9 have no last-layout field.
-                Ret = Ver & "--##--" & Rec & "--##--" & Vers & "--##--" & CW & "--##--" & ScanF
+                Ret = Verzeichnis & "--##--" & Ressourcen & "--##--" & Vers & "--##--" & CW & "--##--" & ScanF
             Catch m As Exception
             End Try
 
@@ -140,8 +140,8 @@ Partial Public Class BrinoliaIniHelper
                 k = ThisKey.OpenSubKey("SOFTWARE\Wow6432Node\Trend\BRINOLIA 7.00\EEXP", False)
 
                 Dir = k.GetValue("Directory").ToString
-                Rec = k.GetValue("ResBase").ToString
-                Ver = k.GetValue("Directory").ToString
+                Ressourcen = k.GetValue("ResBase").ToString
+                Verzeichnis = k.GetValue("Directory").ToString
                 Dim Version1 As UInt32 = 0
                 Version1 = CUInt(k.GetValue("Version", 0))
                 If Version1 > 0 Then
@@ -153,7 +153,7 @@ Partial Public Class BrinoliaIniHelper
                 CtrlWindow1 = CUInt(k.GetValue("CtrlWindow").ToString)
                 CW = CtrlWindow1 <> 0
                 ScanF = k.GetValue("Scan").ToString
-                Ret = Ver & "--##--" & Rec & "--##--" & Vers & "--##--" & CW & "--##--" & ScanF
+                Ret = Verzeichnis & "--##--" & Ressourcen & "--##--" & Vers & "--##--" & CW & "--##--" & ScanF
 
             Catch m As Exception
             End Try
@@ -167,8 +167,8 @@ Partial Public Class BrinoliaIniHelper
                 k = ThisKey.OpenSubKey("SOFTWARE\Trend\BRINOLIA 8.00\EEXP", False)
 
                 Dir = k.GetValue("Directory").ToString
-                Rec = k.GetValue("ResBase").ToString
-                Ver = k.GetValue("Directory").ToString
+                Ressourcen = k.GetValue("ResBase").ToString
+                Verzeichnis = k.GetValue("Directory").ToString
                 Dim Version1 As UInt32 = 0
                 Version1 = CUInt(k.GetValue("Version", 0))
                 If Version1 > 0 Then
@@ -181,7 +181,7 @@ Partial Public Class BrinoliaIniHelper
                 CtrlWindow1 = CUInt(k.GetValue("CtrlWindow").ToString)
                 CW = CtrlWindow1 <> 0
                 ScanF = k.GetValue("Scan").ToString
-                Ret = Ver & "--##--" & Rec & "--##--" & Vers & "--##--" & CW & "--##--" & ScanF
+                Ret = Verzeichnis & "--##--" & Ressourcen & "--##--" & Vers & "--##--" & CW & "--##--" & ScanF
             Catch m As Exception
             End Try
 
@@ -191,8 +191,8 @@ Partial Public Class BrinoliaIniHelper
                 k = ThisKey.OpenSubKey("SOFTWARE\Wow6432Node\Trend\BRINOLIA 8.00\EEXP", False)
 
                 Dir = k.GetValue("Directory").ToString
-                Rec = k.GetValue("ResBase").ToString
-                Ver = k.GetValue("Directory").ToString
+                Ressourcen = k.GetValue("ResBase").ToString
+                Verzeichnis = k.GetValue("Directory").ToString
                 Dim Version1 As UInt32 = 0
                 Version1 = CUInt(k.GetValue("Version", 0))
                 If Version1 > 0 Then
@@ -204,7 +204,7 @@ Partial Public Class BrinoliaIniHelper
                 CtrlWindow1 = CUInt(k.GetValue("CtrlWindow").ToString)
                 CW = CtrlWindow1 <> 0
                 ScanF = k.GetValue("Scan").ToString
-                Ret = Ver & "--##--" & Rec & "--##--" & Vers & "--##--" & CW & "--##--" & ScanF
+                Ret = Verzeichnis & "--##--" & Ressourcen & "--##--" & Vers & "--##--" & CW & "--##--" & ScanF
             Catch m As Exception
             End Try
         End If
@@ -216,8 +216,8 @@ Partial Public Class BrinoliaIniHelper
                 k = ThisKey.OpenSubKey("SOFTWARE\Trend\BRINOLIA 9.00\EEXP", False)
 
                 Dir = k.GetValue("Directory").ToString
-                Rec = k.GetValue("ResBase").ToString
-                Ver = k.GetValue("Directory").ToString
+                Ressourcen = k.GetValue("ResBase").ToString
+                Verzeichnis = k.GetValue("Directory").ToString
                 Dim Version1 As UInt32 = 0
                 Version1 = CUInt(k.GetValue("Version", 0))
                 If Version1 > 0 Then
@@ -230,7 +230,7 @@ Partial Public Class BrinoliaIniHelper
                 CtrlWindow1 = CUInt(k.GetValue("CtrlWindow").ToString)
                 CW = CtrlWindow1 <> 0
                 ScanF = k.GetValue("Scan").ToString
-                Ret = Ver & "--##--" & Rec & "--##--" & Vers & "--##--" & CW & "--##--" & ScanF
+                Ret = Verzeichnis & "--##--" & Ressourcen & "--##--" & Vers & "--##--" & CW & "--##--" & ScanF
             Catch m As Exception
             End Try
 
@@ -240,8 +240,8 @@ Partial Public Class BrinoliaIniHelper
                 k = ThisKey.OpenSubKey("SOFTWARE\Wow6432Node\Trend\BRINOLIA 9.00\EEXP", False)
 
                 Dir = k.GetValue("Directory").ToString
-                Rec = k.GetValue("ResBase").ToString
-                Ver = k.GetValue("Directory").ToString
+                Ressourcen = k.GetValue("ResBase").ToString
+                Verzeichnis = k.GetValue("Directory").ToString
                 Dim Version1 As UInt32 = 0
                 Version1 = CUInt(k.GetValue("Version", 0))
                 If Version1 > 0 Then
@@ -253,7 +253,7 @@ Partial Public Class BrinoliaIniHelper
                 CtrlWindow1 = CUInt(k.GetValue("CtrlWindow").ToString)
                 CW = CtrlWindow1 <> 0
                 ScanF = k.GetValue("Scan").ToString
-                Ret = Ver & "--##--" & Rec & "--##--" & Vers & "--##--" & CW & "--##--" & ScanF
+                Ret = Verzeichnis & "--##--" & Ressourcen & "--##--" & Vers & "--##--" & CW & "--##--" & ScanF
             Catch m As Exception
             End Try
         End If
@@ -268,8 +268,8 @@ Partial Public Class BrinoliaIniHelper
 
                 Dir = k.GetValue("Directory").ToString
                 LastAnl = k.GetValue("LastAnl").ToString
-                Rec = k.GetValue("ResBase").ToString
-                Ver = k.GetValue("Directory").ToString
+                Ressourcen = k.GetValue("ResBase").ToString
+                Verzeichnis = k.GetValue("Directory").ToString
                 Dim CtrlWindow1 As UInt32 = 0
                 CtrlWindow1 = CType(k.GetValue("CtrlWindow").ToString, UInt32)
                 CW = CtrlWindow1 <> 0
@@ -283,7 +283,7 @@ Partial Public Class BrinoliaIniHelper
                 End If
 
                 ' Six fields, with CW written as True or False.
-                Ret = Ver & "--##--" & Rec & "--##--" & Vers & "--##--" & CW & "--##--" & ScanF & "--##--" & LastAnl
+                Ret = Verzeichnis & "--##--" & Ressourcen & "--##--" & Vers & "--##--" & CW & "--##--" & ScanF & "--##--" & LastAnl
             Catch m As Exception
             End Try
             'Test 32bit
@@ -293,8 +293,8 @@ Partial Public Class BrinoliaIniHelper
 
                 Dir = k.GetValue("Directory").ToString
                 LastAnl = k.GetValue("LastAnl").ToString
-                Rec = k.GetValue("ResBase").ToString
-                Ver = k.GetValue("Directory").ToString
+                Ressourcen = k.GetValue("ResBase").ToString
+                Verzeichnis = k.GetValue("Directory").ToString
                 Dim CtrlWindow1 As UInt32 = 0
                 CtrlWindow1 = CUInt(k.GetValue("CtrlWindow").ToString)
                 CW = CtrlWindow1 <> 0
@@ -307,7 +307,7 @@ Partial Public Class BrinoliaIniHelper
                     Vers = 0
                 End If
 
-                Ret = Ver & "--##--" & Rec & "--##--" & Vers & "--##--" & CW & "--##--" & ScanF & "--##--" & LastAnl
+                Ret = Verzeichnis & "--##--" & Ressourcen & "--##--" & Vers & "--##--" & CW & "--##--" & ScanF & "--##--" & LastAnl
             Catch m As Exception
             End Try
         End If
@@ -390,9 +390,9 @@ Partial Public Class BrinoliaIniHelper
                 ScanFU = k1.GetValue("Scan").ToString
                 VersionOld = CUInt(k1.GetValue("Version", 0))
                 ' The resource folder is derived from Dir, not read from ResBase. If neither
-                ' machine key was found, Dir is empty and Rec becomes "\Resourcen". A result is
+                ' machine key was found, Dir is empty and Ressourcen becomes "\Resourcen". A result is
                 ' still returned as long as a user key exists.
-                Rec = Dir + "\Resourcen"
+                Ressourcen = Dir + "\Resourcen"
 
                 If VersionOld > 0 Then
                     ' 720896 is 11 × 65536. Example: a stored 720901 gives "5". A missing Version
@@ -404,7 +404,7 @@ Partial Public Class BrinoliaIniHelper
 
                 ' Six fields. The fourth is the raw CtrlWindow number, such as "0" or "1", unlike
                 ' versions 7 to 10, which write True or False.
-                Ret = Dir & "--##--" & Rec & "--##--" & Vers2 & "--##--" & CTRLWindow & "--##--" & ScanFU & "--##--" & LastUser
+                Ret = Dir & "--##--" & Ressourcen & "--##--" & Vers2 & "--##--" & CTRLWindow & "--##--" & ScanFU & "--##--" & LastUser
             Catch m As Exception
             End Try
 
@@ -475,7 +475,7 @@ Partial Public Class BrinoliaIniHelper
                 CTRLWindow = CType(k1.GetValue("CtrlWindow").ToString, UInt32)
                 ScanFU = k1.GetValue("Scan").ToString
                 VersionOld = CUInt(k1.GetValue("Version", 0))
-                Rec = Dir + "\Resourcen"
+                Ressourcen = Dir + "\Resourcen"
 
                 If VersionOld > 0 Then
                     ' 786432 is 12 × 65536. Example: a stored 786436 gives "4".
@@ -484,7 +484,7 @@ Partial Public Class BrinoliaIniHelper
                     Vers2 = 0
                 End If
 
-                Ret = Dir & "--##--" & Rec & "--##--" & Vers2 & "--##--" & CTRLWindow & "--##--" & ScanFU & "--##--" & LastUser
+                Ret = Dir & "--##--" & Ressourcen & "--##--" & Vers2 & "--##--" & CTRLWindow & "--##--" & ScanFU & "--##--" & LastUser
             Catch m As Exception
             End Try
         End If
@@ -554,7 +554,7 @@ Partial Public Class BrinoliaIniHelper
                 CTRLWindow = CType(k1.GetValue("CtrlWindow").ToString, UInt32)
                 ScanFU = k1.GetValue("Scan").ToString
                 VersionOld = CUInt(k1.GetValue("Version", 0))
-                Rec = Dir + "\Resourcen"
+                Ressourcen = Dir + "\Resourcen"
 
                 If VersionOld > 0 Then
                     ' 851968 is 13 × 65536. Example: a stored 851970 gives "2".
@@ -563,7 +563,7 @@ Partial Public Class BrinoliaIniHelper
                     Vers2 = 0
                 End If
 
-                Ret = Dir & "--##--" & Rec & "--##--" & Vers2 & "--##--" & CTRLWindow & "--##--" & ScanFU & "--##--" & LastUser
+                Ret = Dir & "--##--" & Ressourcen & "--##--" & Vers2 & "--##--" & CTRLWindow & "--##--" & ScanFU & "--##--" & LastUser
             Catch m As Exception
             End Try
         End If
@@ -633,7 +633,7 @@ Partial Public Class BrinoliaIniHelper
                 CTRLWindow = CType(k1.GetValue("CtrlWindow").ToString, UInt32)
                 ScanFU = k1.GetValue("Scan").ToString
                 VersionOld = CUInt(k1.GetValue("Version", 0))
-                Rec = Dir + "\Resourcen"
+                Ressourcen = Dir + "\Resourcen"
 
                 If VersionOld > 0 Then
                     Vers2 = VersionOld - 917504
@@ -641,7 +641,7 @@ Partial Public Class BrinoliaIniHelper
                     Vers2 = 0
                 End If
 
-                Ret = Dir & "--##--" & Rec & "--##--" & Vers2 & "--##--" & CTRLWindow & "--##--" & ScanFU & "--##--" & LastUser
+                Ret = Dir & "--##--" & Ressourcen & "--##--" & Vers2 & "--##--" & CTRLWindow & "--##--" & ScanFU & "--##--" & LastUser
             Catch m As Exception
             End Try
         End If
@@ -711,7 +711,7 @@ Partial Public Class BrinoliaIniHelper
                 CTRLWindow = CType(k1.GetValue("CtrlWindow").ToString, UInt32)
                 ScanFU = k1.GetValue("Scan").ToString
                 VersionOld = CUInt(k1.GetValue("Version", 0))
-                Rec = Dir + "\Resourcen"
+                Ressourcen = Dir + "\Resourcen"
 
                 If VersionOld > 0 Then
                     Vers2 = VersionOld - 983040
@@ -719,7 +719,7 @@ Partial Public Class BrinoliaIniHelper
                     Vers2 = 0
                 End If
 
-                Ret = Dir & "--##--" & Rec & "--##--" & Vers2 & "--##--" & CTRLWindow & "--##--" & ScanFU & "--##--" & LastUser
+                Ret = Dir & "--##--" & Ressourcen & "--##--" & Vers2 & "--##--" & CTRLWindow & "--##--" & ScanFU & "--##--" & LastUser
             Catch m As Exception
             End Try
         End If
