@@ -58,7 +58,7 @@ Public Class frm_Auswahl
             ' Datei is already upper case, so this matches any spelling of "http".
             If Datei.StartsWith("HTTP") Then
 
-            ElseIf Datei <> "" Then
+            Else
                 Panel1.Visible = True
 
                 player.MediaFile = UCase(Application.StartupPath & "\Video\") & Datei

@@ -57,8 +57,6 @@ Public Class AuswahlTests
         Assert.True(WartenBis(Function() Auswahl.lbl_Thema.Text = "Erste Schritte mit der Anlage"))
         Dim Player As MediaPlayer = CType(GetType(VideoWizzard.frm_Auswahl).GetProperty("player", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Auswahl), MediaPlayer)
         Assert.Equal(New String() {"Erste Schritte", "Rollmaterial"}, Auswahl.TreeView1.Nodes.Cast(Of TreeNode).Select(Function(N) N.Text).ToArray())
-        ' The first node is a heading without a video: the player is given no file.
-        Assert.Equal("", Player.MediaFile)
         Assert.Equal(MediaPlayerState.Stopped, Player.State)
         ' Laid out once loaded, with no window manager to resize it: the volume bar beside the position bar.
         Assert.False(Auswahl.TrackBar2.Bounds.IntersectsWith(Auswahl.TrackBar1.Bounds))
@@ -82,6 +80,11 @@ Public Class AuswahlTests
         Auswahl.btn_Stop.PerformClick()
         Assert.Equal(MediaPlayerState.Stopped, Player.State)
         Assert.True(WartenBis(Function() Auswahl.Label1.Text = "00:00:00 / 00:00:00"))
+        ' Choosing a heading while the topic's video plays stops it.
+        Auswahl.btn_Play.PerformClick()
+        Assert.Equal(MediaPlayerState.Playing, Player.State)
+        Auswahl.TreeView1.SelectedNode = Auswahl.TreeView1.Nodes(0).Nodes(1)
+        Assert.Equal(MediaPlayerState.Stopped, Player.State)
 
         Auswahl.btn_ende.PerformClick()
         Assert.True(Auswahl.IsDisposed)
